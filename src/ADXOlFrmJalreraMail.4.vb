@@ -105,6 +105,13 @@ Partial Public Class ADXOlFrmJalreraMail
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Fills cbMsgWorker with all workers and preselects accountNo, as the dialog does.
+    ''' </summary>
+    Public Sub SetWorkerToSendMsg(ByVal accountNo As String)
+        oai.SetWorkerToSendMsg(cbMsgWorker, accountNo)
+    End Sub
+
     Private Sub AttchDataGrid_EditingControlShowing(ByVal sender As Object, ByVal e As DataGridViewEditingControlShowingEventArgs) Handles AttchDataGrid.EditingControlShowing
         Dim comboBox As ComboBox
         ' Only the combo column at index 3 drives the dependent list in column 4 of the same row.

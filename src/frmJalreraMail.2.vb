@@ -1,6 +1,6 @@
 Option Compare Text
 
-Imports Outlook
+Imports Microsoft.Office.Interop.Outlook
 Imports System.Data.SqlClient
 Imports System.IO
 Imports System.Collections

@@ -145,53 +145,10 @@ Partial Public Class frmJalreraMail
 
     End Function
     ''' <summary>
-    ''' Fills cbMsgWorker with all accounts and preselects accountNo. If no account matches, accInd
-    ''' stays 0 and the first worker is selected.
+    ''' Fills cbMsgWorker with all workers and preselects accountNo (see AddinModule.SetWorkerToSendMsg).
     ''' </summary>
     Public Sub SetWorkerToSendMsg(ByVal accountNo As String)
-        Try
-            ' DataSource must be cleared before Items.Clear, because a bound ComboBox does not
-            ' allow its Items to be changed.
-            cbMsgWorker.DataSource = Nothing
-            cbMsgWorker.Items.Clear()
-            arrSendAccount = New ArrayList
-            accountRs = oai.GetRecordsetToForm("", "AccountCmb", 1, "", "", False)
-        Catch ex As Exception
-            MsgBox(ex.Message + " DataLoad 9 ")
-        End Try
-
-        Dim j As Integer
-        Dim accInd As Integer
-
-        Try
-            ' If the recordset is empty, the combo is left with no items and SelectedIndex stays
-            ' -1, so no reminder is sent.
-            If Not accountRs.EOF Then
-                accountRs.MoveFirst()
-                j = 0
-                While Not accountRs.EOF
-                    arrSendAccount.Add(New ArrayRec5(accountRs.Fields("Name_009").Value.ToString, "", accountRs.Fields("Account_No").Value.ToString, "", ""))
-                    If accountRs.Fields("Account_No").Value.ToString = accountNo Then
-                        accInd = j
-                    End If
-                    j = j + 1
-                    accountRs.MoveNext()
-                End While
-                ' DisplayMember and ValueMember are set after DataSource so that SelectedValue
-                ' returns the Account_No stored in v3.
-                cbMsgWorker.DataSource = arrSendAccount
-                cbMsgWorker.DisplayMember = "v1"
-                cbMsgWorker.ValueMember = "v3"
-                cbMsgWorker.SelectedIndex = accInd
-            End If
-
-            accountRs.Close()
-            accountRs = Nothing
-
-        Catch ex As Exception
-            MsgBox(ex.Message + " DataLoad 510 ")
-        End Try
-
+        oai.SetWorkerToSendMsg(cbMsgWorker, accountNo)
     End Sub
 
 
