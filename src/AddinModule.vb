@@ -145,9 +145,9 @@ Public Class AddinModule
             Case "Filecmb"
                 Select Case type
                     Case 1, 2
-                        Return Query(fileCols & " AND f.Account_No_001=?" & mainFile & FileTextMatch(type) & openOnly, currSys, key1, text)
+                        Return Query(fileCols & " AND f.Account_No_001=?" & mainFile & openOnly & FileTextMatch(type), currSys, key1, text)
                     Case 9, 10
-                        Return Query(fileCols & mainFile & FileTextMatch(type - 8) & openOnly, currSys, text)
+                        Return Query(fileCols & mainFile & openOnly & FileTextMatch(type - 8), currSys, text)
                     Case 3, 4
                         Return Query(fileCols & " AND f.Civil_File_No LIKE '%'||?||'%'" & openOnly & " ORDER BY f.File_No", currSys, text)
                     Case 5, 6

@@ -1286,7 +1286,7 @@ startletter:
                 Next
             Else
                 maxdocno = CStr(CDbl(Credit_Recordset.Fields("mx").Value) + 1)
-                For a = sSQL.Length To 6
+                For a = maxdocno.Length To 6
                     maxdocno = "0" + maxdocno
                 Next
             End If
@@ -1315,7 +1315,7 @@ startletter:
 ' one.
 lerError:
         maxdocno = CStr(CDbl(maxdocno) + 1)
-        For a = sSQL.Length To 6
+        For a = maxdocno.Length To 6
             maxdocno = "0" + maxdocno
         Next
         Credit_Recordset.Fields("Doc_No_35").Value = maxdocno

@@ -142,6 +142,8 @@ Friend Module Ui
                                               failure = ex
                                           End Try
                                       End Sub)
+        ' The office's Windows is Hebrew: dates are day first.
+        t.CurrentCulture = New Globalization.CultureInfo("he-IL")
         t.SetApartmentState(Threading.ApartmentState.STA)
         t.Start()
         t.Join()

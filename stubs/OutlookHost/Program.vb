@@ -11,6 +11,8 @@ Namespace OutlookHost
         <STAThread>
         Public Sub Main(ByVal args() As String)
             Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
+            ' The office's Windows is Hebrew: dates are day first.
+            Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("he-IL")
             For Each db As String In {"office.db", "archive.db"}
                 If Not IO.File.Exists(db) Then MakeDatabase(db)
             Next
