@@ -186,6 +186,30 @@ Public Class AddinModule
     End Function
 #End Region
 
+#Region "Lists shared by the dialog and the pane"
+    ''' <summary>The data files of the settings, the current one chosen.</summary>
+    Public Sub FillDataFiles(ByVal cbSysFile As ComboBox)
+        cbSysFile.Items.Clear()
+        cbSysFile.Items.AddRange(DataFiles)
+        cbSysFile.SelectedItem = AccDataPath
+    End Sub
+
+    ''' <summary>The systems of the current data file, the current one chosen.</summary>
+    Public Sub FillSystems(ByVal cbSystem As ComboBox)
+        Dim systems As New ArrayList
+        Dim rs As ADODB.Recordset = GetRecordsetToForm("", "cbSystem", 0, "", "", False)
+        Do While Not rs.EOF
+            systems.Add(New ArrayRec5(rs.Fields("Description").Value.ToString, "", rs.Fields("System_No").Value.ToString, "", ""))
+            rs.MoveNext()
+        Loop
+        rs.Close()
+        cbSystem.DataSource = Nothing
+        cbSystem.DataSource = systems
+        cbSystem.DisplayMember = "v1"
+        cbSystem.ValueMember = "v3"
+        cbSystem.SelectedValue = currSys
+    End Sub
+
     ''' <summary>
     ''' Fills a form's cbMsgWorker with all workers and preselects accountNo. If no account matches, accInd
     ''' stays 0 and the first worker is selected.
@@ -237,5 +261,6 @@ Public Class AddinModule
         End Try
 
     End Sub
+#End Region
 
 End Class

@@ -266,12 +266,12 @@ Public Class JalreraDocData
         End Try
 
         Dim pathSgn As String
-        ' Signed items (itemType 15) are copied from this fixed .sgn file. The .pdf at the same
-        ' place is removed first, and a failure to remove it is ignored.
-        pathSgn = "C:\sollator\pdftosign.sgn"
+        ' Signed items (itemType 15) are copied from the .sgn file in the add-in's sign folder. The
+        ' .pdf at the same place is removed first, and a failure to remove it is ignored.
+        pathSgn = oai.SignFolder & "\pdftosign.sgn"
         Try
-            If System.IO.File.Exists("C:\sollator\pdftosign.pdf") = True Then
-                System.IO.File.Delete("C:\sollator\pdftosign.pdf")
+            If System.IO.File.Exists(oai.SignFolder & "\pdftosign.pdf") = True Then
+                System.IO.File.Delete(oai.SignFolder & "\pdftosign.pdf")
             End If
         Catch ex As Exception
 

@@ -224,7 +224,7 @@ Partial Public Class frmJalreraMail
                     ' that field would not be treated as required.
                     If lbltype.ForeColor.ToString = Color.Red.ToString Then
                         ' A row's own value overrides the form-wide field. Column 2 is doc type, 3
-                        ' subject, 4 recipient/sender and 5 description, so a row with its own doc
+                        ' subject, 5 recipient/sender and 6 description, so a row with its own doc
                         ' type passes even when DocTypecmb is empty.
                         If AttchDataGrid.Rows(Tcnt).Cells(2).Value = Nothing Then
                             If DocTypecmb.SelectedIndex = -1 Then
@@ -245,7 +245,7 @@ Partial Public Class frmJalreraMail
                         End If
                     End If
                     If lbldescr.ForeColor.ToString = Color.Red.ToString Then
-                        If AttchDataGrid.Rows(Tcnt).Cells(5).Value = Nothing Then
+                        If AttchDataGrid.Rows(Tcnt).Cells(6).Value = Nothing Then
                             If Descrtxt.Text = "" Then
                                 ErrorStr = "לא נבחר תאור"
                                 CheckMustFieldsGrid = False
@@ -254,7 +254,7 @@ Partial Public Class frmJalreraMail
                         End If
                     End If
                     If lblto.ForeColor.ToString = Color.Red.ToString Then
-                        If AttchDataGrid.Rows(Tcnt).Cells(4).Value = Nothing Then
+                        If AttchDataGrid.Rows(Tcnt).Cells(5).Value = Nothing Then
                             If txttobox.Text = "" Then
                                 ErrorStr = "לא נבחר נמען/שולח"
                                 CheckMustFieldsGrid = False

@@ -337,22 +337,22 @@ Partial Public Class frmJalreraMail
                                             ' from an earlier attachment are removed first. A
                                             ' failed delete is ignored, and the save and sign
                                             ' still run.
-                                            If System.IO.File.Exists("C:\masig\pdftosign.pdf") Then
-                                                System.IO.File.Delete("C:\masig\pdftosign.pdf")
+                                            If System.IO.File.Exists(oai.SignFolder & "\pdftosign.pdf") Then
+                                                System.IO.File.Delete(oai.SignFolder & "\pdftosign.pdf")
                                             End If
                                         Catch ex As Exception
 
                                         End Try
                                         Try
-                                            If System.IO.File.Exists("C:\masig\pdftosign.sgn") Then
-                                                System.IO.File.Delete("C:\masig\pdftosign.sgn")
+                                            If System.IO.File.Exists(oai.SignFolder & "\pdftosign.sgn") Then
+                                                System.IO.File.Delete(oai.SignFolder & "\pdftosign.sgn")
                                             End If
                                         Catch ex As Exception
 
                                         End Try
-                                        oMI.Attachments.Item(iAttCnt + 1).SaveAsFile("C:\masig\pdftosign.pdf")
+                                        oMI.Attachments.Item(iAttCnt + 1).SaveAsFile(oai.SignFolder & "\pdftosign.pdf")
                                         Dim oCon As New ConvertToSign
-                                        Dim bsigned As Boolean = oCon.SignPDF("111", "C:\masig\pdftosign.pdf", "C:\masig\pdftosign.sgn", "pdftosign", "pdf")
+                                        Dim bsigned As Boolean = oCon.SignPDF("111", oai.SignFolder & "\pdftosign.pdf", oai.SignFolder & "\pdftosign.sgn", "pdftosign", "pdf")
                                         ' If signing fails, only a message is shown. The unsigned
                                         ' original has already been filed above, and the loop goes
                                         ' on to the next attachment.
@@ -371,22 +371,22 @@ Partial Public Class frmJalreraMail
                                     If sExt.ToLower = "pdf" Then
                                         DocData.itemType = 15
                                         Try
-                                            If System.IO.File.Exists("C:\masig\pdftosign.pdf") Then
-                                                System.IO.File.Delete("C:\masig\pdftosign.pdf")
+                                            If System.IO.File.Exists(oai.SignFolder & "\pdftosign.pdf") Then
+                                                System.IO.File.Delete(oai.SignFolder & "\pdftosign.pdf")
                                             End If
                                         Catch ex As Exception
 
                                         End Try
                                         Try
-                                            If System.IO.File.Exists("C:\masig\pdftosign.sgn") Then
-                                                System.IO.File.Delete("C:\masig\pdftosign.sgn")
+                                            If System.IO.File.Exists(oai.SignFolder & "\pdftosign.sgn") Then
+                                                System.IO.File.Delete(oai.SignFolder & "\pdftosign.sgn")
                                             End If
                                         Catch ex As Exception
 
                                         End Try
-                                        oMI.Attachments.Item(iAttCnt + 1).SaveAsFile("C:\masig\pdftosign.pdf")
+                                        oMI.Attachments.Item(iAttCnt + 1).SaveAsFile(oai.SignFolder & "\pdftosign.pdf")
                                         Dim oCon As New ConvertToSign
-                                        Dim bsigned As Boolean = oCon.SignPDF("111", "C:\masig\pdftosign.pdf", "C:\masig\pdftosign.sgn", "pdftosign", "pdf")
+                                        Dim bsigned As Boolean = oCon.SignPDF("111", oai.SignFolder & "\pdftosign.pdf", oai.SignFolder & "\pdftosign.sgn", "pdftosign", "pdf")
                                         If bsigned = False Then
                                             MsgBox(s2 + " לא מצליח להחתם")
                                         Else
@@ -404,22 +404,22 @@ Partial Public Class frmJalreraMail
                                 If sExt.ToLower = "pdf" Then
                                     DocData.itemType = 15
                                     Try
-                                        If System.IO.File.Exists("C:\masig\pdftosign.pdf") Then
-                                            System.IO.File.Delete("C:\masig\pdftosign.pdf")
+                                        If System.IO.File.Exists(oai.SignFolder & "\pdftosign.pdf") Then
+                                            System.IO.File.Delete(oai.SignFolder & "\pdftosign.pdf")
                                         End If
                                     Catch ex As Exception
 
                                     End Try
                                     Try
-                                        If System.IO.File.Exists("C:\masig\pdftosign.sgn") Then
-                                            System.IO.File.Delete("C:\masig\pdftosign.sgn")
+                                        If System.IO.File.Exists(oai.SignFolder & "\pdftosign.sgn") Then
+                                            System.IO.File.Delete(oai.SignFolder & "\pdftosign.sgn")
                                         End If
                                     Catch ex As Exception
 
                                     End Try
-                                    oMI.Attachments.Item(iAttCnt + 1).SaveAsFile("C:\masig\pdftosign.pdf")
+                                    oMI.Attachments.Item(iAttCnt + 1).SaveAsFile(oai.SignFolder & "\pdftosign.pdf")
                                     Dim oCon As New ConvertToSign
-                                    Dim bsigned As Boolean = oCon.SignPDF("111", "C:\masig\pdftosign.pdf", "C:\masig\pdftosign.sgn", "pdftosign", "pdf")
+                                    Dim bsigned As Boolean = oCon.SignPDF("111", oai.SignFolder & "\pdftosign.pdf", oai.SignFolder & "\pdftosign.sgn", "pdftosign", "pdf")
                                     If bsigned = False Then
                                         MsgBox(s2 + " לא מצליח להחתם")
                                     Else
@@ -536,22 +536,22 @@ Partial Public Class frmJalreraMail
                                 If sExt.ToLower = "pdf" Then
                                     DocData.itemType = 15
                                     Try
-                                        If System.IO.File.Exists("C:\masig\pdftosign.pdf") Then
-                                            System.IO.File.Delete("C:\masig\pdftosign.pdf")
+                                        If System.IO.File.Exists(oai.SignFolder & "\pdftosign.pdf") Then
+                                            System.IO.File.Delete(oai.SignFolder & "\pdftosign.pdf")
                                         End If
                                     Catch ex As Exception
 
                                     End Try
                                     Try
-                                        If System.IO.File.Exists("C:\masig\pdftosign.sgn") Then
-                                            System.IO.File.Delete("C:\masig\pdftosign.sgn")
+                                        If System.IO.File.Exists(oai.SignFolder & "\pdftosign.sgn") Then
+                                            System.IO.File.Delete(oai.SignFolder & "\pdftosign.sgn")
                                         End If
                                     Catch ex As Exception
 
                                     End Try
-                                    oMI.Attachments.Item(iAttCnt + 1).SaveAsFile("C:\masig\pdftosign.pdf")
+                                    oMI.Attachments.Item(iAttCnt + 1).SaveAsFile(oai.SignFolder & "\pdftosign.pdf")
                                     Dim oCon As New ConvertToSign
-                                    Dim bsigned As Boolean = oCon.SignPDF("111", "C:\masig\pdftosign.pdf", "C:\masig\pdftosign.sgn", "pdftosign", "pdf")
+                                    Dim bsigned As Boolean = oCon.SignPDF("111", oai.SignFolder & "\pdftosign.pdf", oai.SignFolder & "\pdftosign.sgn", "pdftosign", "pdf")
                                     If bsigned = False Then
                                         MsgBox(s2 + " לא מצליח להחתם")
                                     Else
@@ -566,22 +566,22 @@ Partial Public Class frmJalreraMail
                                 If sExt.ToLower = "pdf" Then
                                     DocData.itemType = 15
                                     Try
-                                        If System.IO.File.Exists("C:\masig\pdftosign.pdf") Then
-                                            System.IO.File.Delete("C:\masig\pdftosign.pdf")
+                                        If System.IO.File.Exists(oai.SignFolder & "\pdftosign.pdf") Then
+                                            System.IO.File.Delete(oai.SignFolder & "\pdftosign.pdf")
                                         End If
                                     Catch ex As Exception
 
                                     End Try
                                     Try
-                                        If System.IO.File.Exists("C:\masig\pdftosign.sgn") Then
-                                            System.IO.File.Delete("C:\masig\pdftosign.sgn")
+                                        If System.IO.File.Exists(oai.SignFolder & "\pdftosign.sgn") Then
+                                            System.IO.File.Delete(oai.SignFolder & "\pdftosign.sgn")
                                         End If
                                     Catch ex As Exception
 
                                     End Try
-                                    oMI.Attachments.Item(iAttCnt + 1).SaveAsFile("C:\masig\pdftosign.pdf")
+                                    oMI.Attachments.Item(iAttCnt + 1).SaveAsFile(oai.SignFolder & "\pdftosign.pdf")
                                     Dim oCon As New ConvertToSign
-                                    Dim bsigned As Boolean = oCon.SignPDF("111", "C:\masig\pdftosign.pdf", "C:\masig\pdftosign.sgn", "pdftosign", "pdf")
+                                    Dim bsigned As Boolean = oCon.SignPDF("111", oai.SignFolder & "\pdftosign.pdf", oai.SignFolder & "\pdftosign.sgn", "pdftosign", "pdf")
                                     If bsigned = False Then
                                         MsgBox(s2 + " לא מצליח להחתם")
                                     Else
@@ -601,22 +601,22 @@ Partial Public Class frmJalreraMail
                             If sExt.ToLower = "pdf" Then
                                 DocData.itemType = 15
                                 Try
-                                    If System.IO.File.Exists("C:\masig\pdftosign.pdf") Then
-                                        System.IO.File.Delete("C:\masig\pdftosign.pdf")
+                                    If System.IO.File.Exists(oai.SignFolder & "\pdftosign.pdf") Then
+                                        System.IO.File.Delete(oai.SignFolder & "\pdftosign.pdf")
                                     End If
                                 Catch ex As Exception
 
                                 End Try
                                 Try
-                                    If System.IO.File.Exists("C:\masig\pdftosign.sgn") Then
-                                        System.IO.File.Delete("C:\masig\pdftosign.sgn")
+                                    If System.IO.File.Exists(oai.SignFolder & "\pdftosign.sgn") Then
+                                        System.IO.File.Delete(oai.SignFolder & "\pdftosign.sgn")
                                     End If
                                 Catch ex As Exception
 
                                 End Try
-                                oMI.Attachments.Item(iAttCnt + 1).SaveAsFile("C:\masig\pdftosign.pdf")
+                                oMI.Attachments.Item(iAttCnt + 1).SaveAsFile(oai.SignFolder & "\pdftosign.pdf")
                                 Dim oCon As New ConvertToSign
-                                Dim bsigned As Boolean = oCon.SignPDF("111", "C:\masig\pdftosign.pdf", "C:\masig\pdftosign.sgn", "pdftosign", "pdf")
+                                Dim bsigned As Boolean = oCon.SignPDF("111", oai.SignFolder & "\pdftosign.pdf", oai.SignFolder & "\pdftosign.sgn", "pdftosign", "pdf")
                                 If bsigned = False Then
                                     MsgBox(s2 + " לא מצליח להחתם")
                                 Else

@@ -155,7 +155,7 @@ Partial Public Class frmJalreraMail
                 Catch ex As Exception
                     MessageBox.Show(ex.Message)
                 Finally
-                    If Not IsNothing(myItem2) Then
+                    If Not IsNothing(myItem2) AndAlso Marshal.IsComObject(myItem2) Then
                         Marshal.ReleaseComObject(myItem2)
                     End If
 
@@ -438,7 +438,7 @@ Partial Public Class frmJalreraMail
                 Catch ex As Exception
                     MessageBox.Show(ex.Message)
                 Finally
-                    If Not IsNothing(myItem3) Then
+                    If Not IsNothing(myItem3) AndAlso Marshal.IsComObject(myItem3) Then
                         Marshal.ReleaseComObject(myItem3)
                     End If
 

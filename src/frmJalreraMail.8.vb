@@ -42,8 +42,8 @@ Partial Public Class frmJalreraMail
         Catch ex As Exception
             System.Windows.Forms.MessageBox.Show(ex.Message)
         Finally
-            If Not IsNothing(oMailItem) Then
-                ' This releases the COM wrapper on every path, including after an error, so
+            If Not IsNothing(oMailItem) AndAlso System.Runtime.InteropServices.Marshal.IsComObject(oMailItem) Then
+                ' This releases a COM wrapper on every path, including after an error, so
                 ' Outlook is not left holding the item.
                 System.Runtime.InteropServices.Marshal.ReleaseComObject(oMailItem)
             End If

@@ -22,4 +22,41 @@ Partial Public Class frmJalreraMail
 
 #End Region
 
+    ''' <summary>
+    ''' Shows the options that the settings turn on, fills the data files and the systems, loads the
+    ''' current system's lists, then the selected items.
+    ''' </summary>
+    Private Sub frmJalreraMail_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
+        cbMsgWorker.Visible = oai.IsSendMsg
+        Label5.Visible = oai.IsSendMsg
+        Button4.Visible = oai.IsSendMsg
+        ComboBox1.Visible = oai.isEfunDocTik
+        Label6.Visible = oai.isEfunDocTik
+        tatcmb.Visible = oai.TatFlag
+        lblSub.Visible = oai.TatFlag
+        firstrun = True
+        oai.FillDataFiles(cbSysFile)
+        oai.FillSystems(cbSystem)
+        firstrun = False
+        changedatabase = True
+        changeSystemFile()
+        dataLoad()
+    End Sub
+
+    Private Sub cbSystem_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cbSystem.SelectedIndexChanged
+        If Not firstrun Then changeSystemFile()
+    End Sub
+
+    ''' <summary>Another data file: the add-in reconnects to it and its systems and lists are loaded.</summary>
+    Private Sub cbSysFile_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cbSysFile.SelectedIndexChanged
+        If firstrun Then Return
+        oai.closeConnection()
+        oai.AccDataPath = cbSysFile.Text
+        firstrun = True
+        oai.FillSystems(cbSystem)
+        firstrun = False
+        changedatabase = True
+        changeSystemFile()
+    End Sub
+
 End Class
