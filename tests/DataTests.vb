@@ -19,7 +19,7 @@ Public Class DataTests
     Public Sub WorkersAndCustomersAreListedForTheCurrentSystem()
         Dim office As New TestOffice
         Dim a As MelleDex.AddinModule = office.Addin
-        Assert.Equal({"W1", "W2"}, Column(a.GetRecordsetToForm("", "AccountCmb", 1, "", "", False), "Account_No").OrderBy(Function(x) x))
+        Assert.Equal({"W101", "W102"}, Column(a.GetRecordsetToForm("", "AccountCmb", 1, "", "", False), "Account_No").OrderBy(Function(x) x))
         ' Without closed files a customer whose files are all closed is left out.
         Assert.Equal({"100"}, Column(a.GetRecordsetToForm("ישראל", "Custcmb", 1, "", "", False), "Account_No"))
         Assert.Equal({"100", "300"}, Column(a.GetRecordsetToForm("ישראל", "Custcmb", 1, "", "", True), "Account_No").OrderBy(Function(x) x))
@@ -27,7 +27,7 @@ Public Class DataTests
         Assert.Equal({"100"}, Column(a.GetRecordsetToForm("100-1", "Custcmb", 3, "", "", False), "Account_No"))
         Assert.Equal({"100"}, Column(a.GetRecordsetToForm("100-1", "Custcmb", 4, "", "", False), "Account_No"))
         a.currSys = "02"
-        Assert.Equal({"W3"}, Column(a.GetRecordsetToForm("", "AccountCmb", 1, "", "", False), "Account_No"))
+        Assert.Equal({"W103"}, Column(a.GetRecordsetToForm("", "AccountCmb", 1, "", "", False), "Account_No"))
         Assert.Equal({"400"}, Column(a.GetRecordsetToForm("", "Custcmb", 1, "", "", False), "Account_No"))
     End Sub
 

@@ -4,6 +4,7 @@ Public Class StartupTests
     Public Sub StartupWatchesSentItemsAndTheCommandOpensTheDialog()
         OnUi(Sub()
                  Dim office As New TestOffice
+                 office.SelectMail("m", "s")
                  Assert.True(office.Addin.sentItemsEvents.IsConnected)
                  Assert.Same(office.App, office.Addin.oApp)
                  Assert.Equal(GetType(ADXOlFrmJalreraMail), office.Addin.Panes.Single().FormType)

@@ -17,15 +17,15 @@ Friend Class TestOffice
         Exec(IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "schema.sql")))
         Exec("INSERT INTO Systems VALUES ('01','ראשי'),('02','נזיקין');
 INSERT INTO THA001_Av (Tax_Year,System_No,Account_No,Name_009,FrmtAccountNo,E_Mail,Status,Credit) VALUES
- ('0001','01','W1','דנה','W1','dana@x','1',NULL),('0001','01','W2','משה','W2','moshe@x','1',NULL),('0001','02','W3','רות','W3','',  '1',NULL),
- ('0001','01','W9','עזב','W9','','0',NULL),('0001','01','glblawyer999','מונה',NULL,NULL,NULL,'0000100'),
+ ('0001','01','W101','דנה','W101','dana@x','1',NULL),('0001','01','W102','משה','W102','moshe@x','1',NULL),('0001','02','W103','רות','W103','',  '1',NULL),
+ ('0001','01','W109','עזב','W109','','0',NULL),('0001','01','glblawyer999','מונה',NULL,NULL,NULL,'0000100'),
  ('0002','01','100','ישראל ישראלי','100',NULL,NULL,NULL),('0002','01','200','חברת הדוגמה','200',NULL,NULL,NULL),
  ('0002','01','300','ישראל ותיק','300',NULL,NULL,NULL),('0002','02','400','נפגע','400',NULL,NULL,NULL);
 INSERT INTO TLA011_File (File_No,FrmtFileNo,Description,System_No_001,Account_No_001,Main_File_No,Closed,Civil_File_No,Policy_No,Claim_No) VALUES
  ('100-1','100-1','תביעת שכר','01','100',NULL,0,'123-01','P-7','CL-9'),('100-2','100-2','ייעוץ','01','100',NULL,1,'124-01',NULL,NULL),
  ('100-1-1','100-1-1','ערעור','01','100','100-1',0,NULL,NULL,NULL),('200-1','200-1','רישום','01','200',NULL,0,NULL,'P-8',NULL),
  ('300-1','300-1','סגור','01','300',NULL,1,NULL,NULL,NULL),('400-1','400-1','תאונה','02','400',NULL,0,NULL,NULL,NULL);
-INSERT INTO tlb015 VALUES ('100-1','0001','01','W2',-1);
+INSERT INTO tlb015 VALUES ('100-1','0001','01','W102',-1);
 INSERT INTO DocTypes VALUES ('01','מכתב'),('01','חוזה'),('02','חוות דעת');
 INSERT INTO Subjects VALUES ('01','S1','דיונים'),('02','S3','רפואי');
 INSERT INTO SubSubjects VALUES ('S1','הוכחות'),('S1','דיון מוקדם');
@@ -36,7 +36,7 @@ INSERT INTO DCFN (ID,Office_Name,Word_Dir,DocCount,Simuchin,Compatibale,New020_3
         Addin.AccDataPath = DbPath
         Addin.DataFiles = {DbPath}
         Addin.currSys = "01"
-        Addin.currAccountNo = "W1"
+        Addin.currAccountNo = "W101"
         Addin.SignFolder = IO.Path.Combine(Folder, "sign")
     End Sub
 
@@ -78,7 +78,7 @@ INSERT INTO DCFN (ID,Office_Name,Word_Dir,DocCount,Simuchin,Compatibale,New020_3
     Public Function SelectMail(ByVal subject As String, ByVal sender As String, ByVal ParamArray attachments() As String) As Outlook.MailItem
         Dim m As New Outlook.MailItem With {.Subject = subject, .SenderName = sender, .ReceivedTime = New Date(2026, 11, 3), .CreationTime = New Date(2026, 11, 3)}
         For Each name As String In attachments
-            m.Attachments.Add(New Outlook.Attachment With {.FileName = name, .Data = Text.Encoding.UTF8.GetBytes("content of " & name)})
+            CType(m.Attachments, List(Of Outlook.Attachment)).Add(New Outlook.Attachment With {.FileName = name, .Data = Text.Encoding.UTF8.GetBytes("content of " & name)})
         Next
         App.ActiveExplorer().Selection.Add(m)
         Return m
@@ -148,6 +148,50 @@ Friend Module Ui
         t.Start()
         t.Join()
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
+    End Sub
+
+    ''' <summary>Opens the dialog as the add-in's command does, and answers its messages.</summary>
+    Public Function Open(ByVal office As TestOffice, ByRef d As Dialogs) As MelleDex.frmJalreraMail
+        Dim f As New MelleDex.frmJalreraMail With {.oai = office.Addin}
+        office.Addin.Setdcfn2()
+        d = New Dialogs(f)
+        f.Show()
+        Return f
+    End Function
+
+    Public Sub Raise(ByVal c As Control, ByVal method As String, ByVal e As EventArgs)
+        c.GetType().GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {e})
+    End Sub
+
+    ''' <summary>Types text into a box and presses Enter.</summary>
+    Public Sub Enter(ByVal c As Control, ByVal text As String)
+        If TypeOf c Is ComboBox Then DirectCast(c, ComboBox).SelectedIndex = -1
+        c.Text = text
+        Raise(c, "OnKeyDown", New KeyEventArgs(Keys.Enter))
+    End Sub
+
+    Public Function Values(ByVal cb As ComboBox) As String
+        Return String.Join(",", cb.Items.Cast(Of Object)().Select(Function(i) If(TypeOf i Is MelleDex.ArrayRec5, DirectCast(i, MelleDex.ArrayRec5).v3, i.ToString())))
+    End Function
+
+    ''' <summary>Picks an entry of a list as a user does.</summary>
+    Public Sub Pick(ByVal cb As ComboBox, ByVal index As Integer)
+        cb.SelectedIndex = -1
+        cb.SelectedIndex = index
+        Raise(cb, "OnClick", EventArgs.Empty)
+    End Sub
+
+    ''' <summary>Customer 100, its file 100-1 and the first document type chosen.</summary>
+    Public Sub ChooseFile(ByVal f As Form)
+        Enter(Find(Of ComboBox)(f, "Custcmb"), "ישראל")
+        Pick(Find(Of ComboBox)(f, "Filecmb"), 0)
+        Dim types As ComboBox = Find(Of ComboBox)(f, "DocTypecmb")
+        Raise(types, "OnGotFocus", EventArgs.Empty)
+        types.SelectedIndex = 0
+    End Sub
+
+    Public Sub Click(ByVal f As Form, ByVal button As String)
+        Find(Of Button)(f, button).PerformClick()
     End Sub
 
     Public Function Find(Of T As Control)(ByVal form As Control, ByVal name As String) As T
