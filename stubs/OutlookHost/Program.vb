@@ -16,7 +16,6 @@ Namespace OutlookHost
             For Each db As String In {"office.db", "archive.db"}
                 If Not IO.File.Exists(db) Then MakeDatabase(db)
             Next
-            IO.Directory.CreateDirectory("sign")
             Dim app As New Outlook.Application
             SelectItems(app, If(args.Length > 0, args(0), "sample\items.txt"))
             Dim addin As New MelleDex.AddinModule
@@ -34,6 +33,12 @@ Namespace OutlookHost
                         cmd.ExecuteNonQuery()
                     End Using
                 Next
+                ' Documents are filed in filed\ beside the host.
+                Using cmd As SqliteCommand = conn.CreateCommand()
+                    cmd.CommandText = "UPDATE DCFN SET Word_Dir = ?"
+                    cmd.Parameters.Add(New SqliteParameter With {.Value = IO.Path.GetFullPath("filed")})
+                    cmd.ExecuteNonQuery()
+                End Using
             End Using
         End Sub
 
