@@ -444,14 +444,57 @@ exit_function:
     End Sub
 
     ''' <summary>
-    ''' oai is assigned before each showing. Every handler in this form calls through it.
+    ''' oai is assigned before each showing. Every handler in this form calls through it. Then the
+    ''' options that the settings turn on are shown, the data files and systems filled, and the
+    ''' current system's lists loaded, as the dialog does.
     ''' </summary>
     Private Sub ADXOlFrmJalreraMail_ADXBeforeFormShow() Handles Me.ADXBeforeFormShow
         Try
             oai = CType(Me.AddinModule, AddinModule)
+            ComboBox1.Visible = oai.isEfunDocTik
+            Label6.Visible = oai.isEfunDocTik
+            tatcmb.Visible = oai.TatFlag
+            lblSub.Visible = oai.TatFlag
+            firstrun = True
+            oai.FillDataFiles(cbSysFile)
+            oai.FillSystems(cbSystem)
+            firstrun = False
+            changedatabase = True
+            changeSystemFile()
         Catch ex As Exception
             MsgBox("ADXOlFrmJalreraMail_ADXBeforeFormShow - " + ex.Message)
         End Try
+    End Sub
+
+    Private Sub cbSystem_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cbSystem.SelectedIndexChanged
+        If Not firstrun Then changeSystemFile()
+    End Sub
+
+    ''' <summary>Another data file: the add-in reconnects to it and its systems and lists are loaded.</summary>
+    Private Sub cbSysFile_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cbSysFile.SelectedIndexChanged
+        If firstrun Then Return
+        oai.closeConnection()
+        oai.AccDataPath = cbSysFile.Text
+        firstrun = True
+        oai.FillSystems(cbSystem)
+        firstrun = False
+        changedatabase = True
+        changeSystemFile()
+    End Sub
+
+    ''' <summary>
+    ''' Save: once the required fields are there, the choices are recorded for the mail being
+    ''' written, and OutlookItemsEventsClass1 files it when it reaches Sent Items.
+    ''' </summary>
+    Private Sub Button1_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Button1.Click
+        If Not SetCheckMustFields(2) Then Exit Sub
+        oai.sentMailRecord = New MailRecord With {
+            .custNum = Custcmb.SelectedValue.ToString,
+            .fileNum = If(oai.TatFlag AndAlso tatcmb.SelectedIndex <> -1, tatcmb.SelectedValue, Filecmb.SelectedValue).ToString,
+            .docType = DocTypecmb.Text, .subj = Subjectcmb.Text, .tatSubj = TatSbjcmb.Text,
+            .descr = Descrtxt.Text, .niman = txttobox.Text, .account = AccountCbm.Text, .myDate = Date_18msk.Text,
+            .efunDoc = If(ComboBox1.SelectedIndex = -1, "", ComboBox1.SelectedValue.ToString)}
+        oai.isSendAndSave = True
     End Sub
 
 #Region "Windows Form Designer generated code"
