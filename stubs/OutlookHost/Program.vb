@@ -116,7 +116,7 @@ Namespace OutlookHost
 
         Public Sub New(ByVal app As Outlook.Application, ByVal addin As AddinExpress.MSO.ADXAddinModule)
             Text = "הודעה חדשה"
-            Width = 1100 : Height = 600
+            Width = 1100 : Height = 780
             Dim body As New TextBox With {.Multiline = True, .Dock = DockStyle.Fill}
             Controls.Add(body)
             For Each pane As AddinExpress.MSO.ADXOlPane In addin.Panes
@@ -124,7 +124,7 @@ Namespace OutlookHost
                 Dim f As AddinExpress.OL.ADXOlForm = pane.CreateForm(addin)
                 f.TopLevel = False
                 f.FormBorderStyle = FormBorderStyle.None
-                f.Dock = DockStyle.Right
+                f.Dock = DockStyle.Top
                 Controls.Add(f)
                 f.Show()
                 Panes.Add(f)
