@@ -194,6 +194,13 @@ Public Class AddinModule
         cbSysFile.SelectedItem = AccDataPath
     End Sub
 
+    ''' <summary>Points the add-in at another data file and lists its systems.</summary>
+    Public Sub ChangeDataFile(ByVal path As String, ByVal cbSystem As ComboBox)
+        closeConnection()
+        AccDataPath = path
+        FillSystems(cbSystem)
+    End Sub
+
     ''' <summary>The systems of the current data file, the current one chosen.</summary>
     Public Sub FillSystems(ByVal cbSystem As ComboBox)
         Dim systems As New ArrayList

@@ -50,10 +50,8 @@ Partial Public Class frmJalreraMail
     ''' <summary>Another data file: the add-in reconnects to it and its systems and lists are loaded.</summary>
     Private Sub cbSysFile_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cbSysFile.SelectedIndexChanged
         If firstrun Then Return
-        oai.closeConnection()
-        oai.AccDataPath = cbSysFile.Text
         firstrun = True
-        oai.FillSystems(cbSystem)
+        oai.ChangeDataFile(cbSysFile.Text, cbSystem)
         firstrun = False
         changedatabase = True
         changeSystemFile()
