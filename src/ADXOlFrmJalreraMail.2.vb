@@ -60,7 +60,7 @@ Partial Public Class ADXOlFrmJalreraMail
                 If OperationType = 1 Then
                     lblsubsubj.ForeColor = System.Drawing.Color.Red
                 Else
-                    If Subjectcmb.SelectedIndex = -1 Then
+                    If TatSbjcmb.SelectedIndex = -1 Then
                         myMsg = "לא נבחר תתנושא"
                         SetCheckMustFields = False
                     End If

@@ -72,7 +72,7 @@ Partial Public Class frmJalreraMail
                         If OperationType = 1 Then
                             lblsubsubj.ForeColor = Color.Red
                         Else
-                            If Subjectcmb.SelectedIndex = -1 Then
+                            If TatSbjcmb.SelectedIndex = -1 Then
                                 msgErr = "לא נבחר תתנושא"
                                 SetCheckMustFields = False
                             End If

@@ -94,6 +94,16 @@ Public Class SaveTests
                  Find(Of TextBox)(f, "Descrtxt").Text = ""
                  Click(f, "Button1")
                  Assert.Equal("לא נבחר תאור", d.Seen.Last())
+                 ' A required sub-subject is not met by the subject alone.
+                 office.Exec("UPDATE DCFN SET MustSubsubject='True'")
+                 Find(Of TextBox)(f, "Descrtxt").Text = "תיאור"
+                 Dim subjects = Find(Of ComboBox)(f, "Subjectcmb")
+                 Raise(subjects, "OnGotFocus", EventArgs.Empty)
+                 Pick(subjects, 0)
+                 Click(f, "Button1")
+                 Assert.Equal("לא נבחר תתנושא", d.Seen.Last())
+                 office.Exec("UPDATE DCFN SET MustSubsubject='False'")
+                 Find(Of TextBox)(f, "Descrtxt").Text = ""
                  ' Attachments: a row's own description will do, but some row must be checked.
                  Find(Of RadioButton)(f, "ImportAttchBtn").Checked = True
                  Find(Of CheckBox)(f, "cbFileName").Checked = False
