@@ -61,12 +61,6 @@ Namespace AddinExpress.MSO
             folder = SourceFolder
         End Sub
 
-        Public ReadOnly Property IsConnected As Boolean
-            Get
-                Return folder IsNot Nothing
-            End Get
-        End Property
-
         Private Sub folder_ItemAdd(ByVal Item As Object) Handles folder.ItemAdd
             ItemAdd(Item, folder)
         End Sub

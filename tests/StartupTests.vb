@@ -5,7 +5,6 @@ Public Class StartupTests
         OnUi(Sub()
                  Dim office As New TestOffice
                  office.SelectMail("m", "s")
-                 Assert.True(office.Addin.sentItemsEvents.IsConnected)
                  Assert.Same(office.App, office.Addin.oApp)
                  Assert.Equal(GetType(ADXOlFrmJalreraMail), office.Addin.Panes.Single().FormType)
                  Dim opened As MelleDex.frmJalreraMail = Nothing
@@ -14,6 +13,11 @@ Public Class StartupTests
                      office.Addin.Commands.Single(Function(c) c.Caption = "שמור במשפטית").PerformClick()
                  End Using
                  Assert.Same(office.Addin, opened.oai)
+                 ' Sent Items is watched: a mail that lands there reaches OutlookItemsEventsClass1.
+                 Using d As New Dialogs
+                     office.App.GetNamespace("MAPI").GetDefaultFolder(Outlook.OlDefaultFolders.olFolderSentMail).Add(New Outlook.MailItem)
+                     Assert.Equal({"Sent Items"}, d.Seen)
+                 End Using
              End Sub)
     End Sub
 
