@@ -80,7 +80,6 @@ Public Class AddinModule
 
     ''' <summary>The command: opens the save dialog on Outlook's current selection.</summary>
     Private Sub saveCommand_Click(ByVal sender As Object, ByVal e As EventArgs) Handles saveCommand.Click
-        Dim dummy As ADODB.Connection = oleDbConn
         Setdcfn2()
         Dim frm As New frmJalreraMail
         frm.oai = Me
