@@ -81,9 +81,10 @@ Public Class AddinModule
     ''' <summary>The command: opens the save dialog on Outlook's current selection.</summary>
     Private Sub saveCommand_Click(ByVal sender As Object, ByVal e As EventArgs) Handles saveCommand.Click
         Setdcfn2()
-        Dim frm As New frmJalreraMail
-        frm.oai = Me
-        frm.ShowDialog()
+        Using frm As New frmJalreraMail
+            frm.oai = Me
+            frm.ShowDialog()
+        End Using
     End Sub
 
 #Region "Office database"

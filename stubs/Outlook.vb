@@ -95,7 +95,12 @@ Namespace Microsoft.Office.Interop.Outlook
             Describe(text)
             t.Text = text.ToString() & Environment.NewLine & Body
             f.Controls.Add(t)
-            If CBool(Modal) Then f.ShowDialog() Else f.Show()
+            If CBool(Modal) Then
+                f.ShowDialog()
+                f.Dispose()
+            Else
+                f.Show()
+            End If
         End Sub
     End Class
 
