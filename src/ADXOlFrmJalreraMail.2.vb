@@ -269,7 +269,9 @@ Partial Public Class ADXOlFrmJalreraMail
 
                     Filecmb.ValueMember = "v3"
                     ' Selecting the first file fires Filecmb_SelectedIndexChanged, which loads
-                    ' sub-files, folders and the lawyer for that file.
+                    ' sub-files, folders and the lawyer for that file. Binding already chose index
+                    ' 0 before ValueMember was set, so -1 comes first.
+                    Filecmb.SelectedIndex = -1
                     Filecmb.SelectedIndex = 0
 
                 End If

@@ -107,7 +107,8 @@ Partial Public Class ADXOlFrmJalreraMail
     Private Sub DocTypecmb_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles DocTypecmb.GotFocus
         ' סוג מסמך
         Try
-            If Not RsType.EOF Then
+            ' Filled once a system, so a chosen type stays.
+            If DocTypecmb.Items.Count = 0 AndAlso Not RsType.EOF Then
                 RsType.MoveFirst()
                 Do While Not RsType.EOF
                     DocTypecmb.Items.Add(RsType.Fields("Description").Value.ToString)
@@ -127,15 +128,18 @@ Partial Public Class ADXOlFrmJalreraMail
 
         ' נושא מסמך
         Try
-            If Not RsSubj.EOF Then
+            ' Filled once a system, as the document types.
+            If arrSubSubj.Count = 0 AndAlso Not RsSubj.EOF Then
                 RsSubj.MoveFirst()
                 Do While Not RsSubj.EOF
                     arrSubSubj.Add(New ArrayRec5(RsSubj.Fields("Description").Value.ToString, "", RsSubj.Fields("TableCode").Value.ToString, "", ""))
                     RsSubj.MoveNext()
                 Loop
-                Subjectcmb.DataSource = arrSubSubj
+                ' The members are set before binding chooses the first subject, whose
+                ' sub-subjects are loaded by its TableCode.
                 Subjectcmb.DisplayMember = "v1"
                 Subjectcmb.ValueMember = "v3"
+                Subjectcmb.DataSource = arrSubSubj
 
                 ' It is rewound here for the same reason as RsType.
                 RsSubj.MoveFirst()
@@ -291,8 +295,8 @@ exit_function:
     Private Sub FileBimshTB_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles FileBimshTB.KeyDown
         fileRs = New ADODB.Recordset
 
-        ' The search mode is set by Label1 and lblCust together: civil file 3 or 4, policy 5 or 6,
-        ' claim 7 or 8. The lower number is used when lblCust reads "שם תיק". The state of
+        ' The search mode is set by Label1 and lblFile together: civil file 3 or 4, policy 5 or 6,
+        ' claim 7 or 8. The lower number is used when lblFile reads "שם תיק". The state of
         ' incCloseFile goes in as the last argument.
         If e.KeyValue = 13 Then
 
@@ -310,7 +314,7 @@ exit_function:
                 ' If Label1 holds none of the three texts, no query runs and fileRs stays
                 ' unopened.
                 If Label1.Text = "תיק אזרחי" Then
-                    If lblCust.Text = "שם תיק" Then            ' בחירת החיפוש לחלפי לקוח / תיק
+                    If lblFile.Text = "שם תיק" Then            ' בחירת החיפוש לחלפי לקוח / תיק
                         If incCloseFile.Checked = True Then
                             fileRs = oai.GetRecordsetToForm(FileBimshTB.Text, "Filecmb", 3, "", "", True)
                         Else
@@ -327,7 +331,7 @@ exit_function:
 
                     End If
                 ElseIf Label1.Text = "מס פוליסה" Then
-                    If lblCust.Text = "שם תיק" Then            ' בחירת החיפוש לחלפי לקוח / תיק
+                    If lblFile.Text = "שם תיק" Then            ' בחירת החיפוש לחלפי לקוח / תיק
                         If incCloseFile.Checked = True Then
                             fileRs = oai.GetRecordsetToForm(FileBimshTB.Text, "Filecmb", 5, "", "", True)
                         Else
@@ -342,7 +346,7 @@ exit_function:
 
                     End If
                 ElseIf Label1.Text = "מס תביעה" Then
-                    If lblCust.Text = "שם תיק" Then            ' בחירת החיפוש לחלפי לקוח / תיק
+                    If lblFile.Text = "שם תיק" Then            ' בחירת החיפוש לחלפי לקוח / תיק
                         If incCloseFile.Checked = True Then
                             fileRs = oai.GetRecordsetToForm(FileBimshTB.Text, "Filecmb", 7, "", "", True)
                         Else

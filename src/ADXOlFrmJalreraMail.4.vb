@@ -90,6 +90,9 @@ Partial Public Class ADXOlFrmJalreraMail
                     Try
                         RsType = oai.GetRecordsetToForm("", "DocTypecmb", 0, "", "", False)
                         RsSubj = oai.GetRecordsetToForm("", "Subjectcmb", 0, "", "", False)
+                        ' Their lists fill from these on their next focus.
+                        DocTypecmb.Items.Clear()
+                        arrSubSubj = New ArrayList
 
                     Catch ex As Exception
 
@@ -116,6 +119,9 @@ Partial Public Class ADXOlFrmJalreraMail
         Dim comboBox As ComboBox
         ' Only the combo column at index 3 drives the dependent list in column 4 of the same row.
         If Not (TypeOf e.Control Is DataGridViewComboBoxEditingControl) OrElse AttchDataGrid.CurrentCell.ColumnIndex <> 3 Then
+            ' The editing control is shared by the combo columns, so one shown for another column
+            ' must not keep the handler.
+            If TypeOf e.Control Is ComboBox Then RemoveHandler DirectCast(e.Control, ComboBox).SelectedIndexChanged, AddressOf comboBox_SelectedIndexChanged
             Exit Sub
         End If
         comboBox = TryCast(e.Control, ComboBox)
@@ -163,7 +169,8 @@ Partial Public Class ADXOlFrmJalreraMail
                 cboSbuject = AttchDataGrid.Rows(varTemp).Cells(4)
                 Try
                     colsubsubj.DataSource = Nothing
-                    colsubsubj.Items.Clear()
+                    ' Clearing the column's items would clear every row's list, so only shared items are.
+                    If colsubsubj.Items.Count > 0 Then colsubsubj.Items.Clear()
                     cboSbuject.Items.Clear()
 
                     RsSubSubj = New ADODB.Recordset

@@ -143,17 +143,19 @@ Public Class AddinModule
                 Dim order As String = If(type = 1, " ORDER BY a.Name_009", " ORDER BY a.Account_No")
                 Return Query(custCols & match & hasOpenFile & order, currSys, text)
             Case "Filecmb"
+                ' The odd of each pair of modes orders by description, the even by number.
+                Dim byNameOrNumber As String = If(type Mod 2 = 1, " ORDER BY f.Description", " ORDER BY f.File_No")
                 Select Case type
                     Case 1, 2
                         Return Query(fileCols & " AND f.Account_No_001=?" & mainFile & openOnly & FileTextMatch(type), currSys, key1, text)
                     Case 9, 10
                         Return Query(fileCols & mainFile & openOnly & FileTextMatch(type - 8), currSys, text)
                     Case 3, 4
-                        Return Query(fileCols & " AND f.Civil_File_No LIKE '%'||?||'%'" & openOnly & " ORDER BY f.File_No", currSys, text)
+                        Return Query(fileCols & " AND f.Civil_File_No LIKE '%'||?||'%'" & openOnly & byNameOrNumber, currSys, text)
                     Case 5, 6
-                        Return Query(fileCols & " AND f.Policy_No LIKE '%'||?||'%'" & openOnly & " ORDER BY f.File_No", currSys, text)
+                        Return Query(fileCols & " AND f.Policy_No LIKE '%'||?||'%'" & openOnly & byNameOrNumber, currSys, text)
                     Case 7, 8
-                        Return Query(fileCols & " AND f.Claim_No LIKE '%'||?||'%'" & openOnly & " ORDER BY f.File_No", currSys, text)
+                        Return Query(fileCols & " AND f.Claim_No LIKE '%'||?||'%'" & openOnly & byNameOrNumber, currSys, text)
                 End Select
             Case "tatcmb"
                 Return Query(fileCols & " AND f.Main_File_No=? AND f.Account_No_001=?" & FileTextMatch(type), currSys, key1, key2, text)

@@ -31,6 +31,7 @@ Public Class OutlookItemsEventsClass1
             Dim mItem As Outlook.MailItem = CType(Item, Outlook.MailItem)
             'Are we in Send & Save
             If oai.isSendAndSave Then
+                Dim filed As Boolean = False
                 Try
                     mD.mailItemDD = mItem
                     mD.itemType = 1
@@ -45,12 +46,14 @@ Public Class OutlookItemsEventsClass1
                     Catch ex As Exception
 
                     End Try
-                    ' The subject is marked only when this call returns without throwing; a failed
-                    ' filing leaves it unchanged.
+                    ' The subject is marked and saved only when this call returns without throwing;
+                    ' a failed filing leaves it unchanged and shows the error instead of success.
                     mD.SaveFileInJalrera(oai.sentMailRecord.custNum, oai.sentMailRecord.fileNum, "msg", oai.sentMailRecord.docType, oai.sentMailRecord.subj, oai.sentMailRecord.tatSubj, oai.sentMailRecord.descr, oai.sentMailRecord.niman, oai.sentMailRecord.account, 0, oai.sentMailRecord.myDate)
                     CType(mItem, Microsoft.Office.Interop.Outlook._MailItem).Subject = "SentJalrera - " & CType(mItem, Microsoft.Office.Interop.Outlook._MailItem).Subject.ToString
+                    mItem.Save()
+                    filed = True
                 Catch ex As Exception
-
+                    MsgBox(ex.Message & " - ItemAdd")
                 End Try
 
                 ' Runs even when filing or marking failed, so later added items are not filed with
@@ -61,7 +64,7 @@ Public Class OutlookItemsEventsClass1
                 Catch ex As Exception
 
                 End Try
-                MsgBox("פעולה הסתיימה בהצלחה")
+                If filed Then MsgBox("פעולה הסתיימה בהצלחה")
             End If
         Catch ex As Exception
 
@@ -103,14 +106,17 @@ Public Class OutlookItemsEventsClass2
             Dim mItem As Outlook.MailItem = CType(Item, Outlook.MailItem)
             'Are we in Send & Save
             If oai.isSendAndSave Then
+                Dim filed As Boolean = False
                 Try
                     mD.mailItemDD = mItem
                     mD.itemType = 1
                     mD.oai = oai
                     mD.SaveFileInJalrera(oai.sentMailRecord.custNum, oai.sentMailRecord.fileNum, "msg", oai.sentMailRecord.docType, oai.sentMailRecord.subj, oai.sentMailRecord.tatSubj, oai.sentMailRecord.descr, oai.sentMailRecord.niman, oai.sentMailRecord.account, 0, oai.sentMailRecord.myDate)
                     CType(mItem, Microsoft.Office.Interop.Outlook._MailItem).Subject = "SentJalrera - " & CType(mItem, Microsoft.Office.Interop.Outlook._MailItem).Subject.ToString
+                    mItem.Save()
+                    filed = True
                 Catch ex As Exception
-
+                    MsgBox(ex.Message & " - ItemAdd")
                 End Try
                 ' Runs even when filing failed, so a later added item does not reuse the same
                 ' record.
@@ -120,7 +126,7 @@ Public Class OutlookItemsEventsClass2
                 Catch ex As Exception
 
                 End Try
-                MsgBox("פעולה הסתיימה בהצלחה")
+                If filed Then MsgBox("פעולה הסתיימה בהצלחה")
             End If
         Catch ex As Exception
 

@@ -280,6 +280,9 @@ Partial Public Class frmJalreraMail
                         Filecmb.DisplayMember = "v2"
                     End If
                     Filecmb.ValueMember = "v3"
+                    ' Binding already chose index 0 before ValueMember was set, so -1 first makes
+                    ' choosing the first file load its lists with its key.
+                    Filecmb.SelectedIndex = -1
                     Filecmb.SelectedIndex = 0
 
                 End If

@@ -128,9 +128,10 @@ Partial Public Class frmJalreraMail
 
     Private Sub DocTypecmb_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DocTypecmb.GotFocus
         Try
-            ' RsType must already be open before the field first gets focus. The final MoveFirst
-            ' leaves the cursor at the start for later readers.
-            If Not RsType.EOF Then
+            ' RsType must already be open before the field first gets focus. The list is filled
+            ' once a system, so a chosen type stays. The final MoveFirst leaves the cursor at the
+            ' start for later readers.
+            If DocTypecmb.Items.Count = 0 AndAlso Not RsType.EOF Then
                 RsType.MoveFirst()
                 While Not RsType.EOF
                     DocTypecmb.Items.Add(RsType.Fields("Description").Value.ToString)
@@ -146,17 +147,19 @@ Partial Public Class frmJalreraMail
 
     Private Sub Subjectcmb_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Subjectcmb.GotFocus
         Try
-            If Not RsSubj.EOF Then
+            ' Filled once a system, as the document types.
+            If arrSubSubj.Count = 0 AndAlso Not RsSubj.EOF Then
                 RsSubj.MoveFirst()
                 While Not RsSubj.EOF
                     ' v3 holds TableCode, which becomes SelectedValue.
-                    ' Subjectcmb_SelectedIndexChanged passes it on to load the sub-subjects.
+                    ' Subjectcmb_SelectedIndexChanged passes it on to load the sub-subjects, so the
+                    ' members are set before binding chooses the first subject.
                     arrSubSubj.Add(New ArrayRec5(RsSubj.Fields("Description").Value.ToString, "", RsSubj.Fields("TableCode").Value.ToString, "", ""))
                     RsSubj.MoveNext()
                 End While
-                Subjectcmb.DataSource = arrSubSubj
                 Subjectcmb.DisplayMember = "v1"
                 Subjectcmb.ValueMember = "v3"
+                Subjectcmb.DataSource = arrSubSubj
                 RsSubj.MoveFirst()
             End If
         Catch ex As Exception
@@ -315,11 +318,11 @@ proc_exit:
                 Filecmb.Items.Clear()
                 arrCust = New ArrayList
                 arrFile = New ArrayList
-                ' Label1's caption picks the search domain and lblCust's caption picks the mode.
+                ' Label1's caption picks the search domain and lblFile's caption picks the mode.
                 ' Together they give codes 3 to 8: civil 3/4, policy 5/6, claim 7/8. The last
                 ' argument adds closed files while incCloseFile is checked.
                 If Label1.Text = "תיק אזרחי" Then
-                    If lblCust.Text = "שם תיק" Then
+                    If lblFile.Text = "שם תיק" Then
                         If incCloseFile.Checked Then
                             fileRs = oai.GetRecordsetToForm(FileBimshTB.Text, "Filecmb", 3, "", "", True)
                         Else
@@ -334,7 +337,7 @@ proc_exit:
                     End If
 
                 ElseIf Label1.Text = "מס פוליסה" Then 'מס פוליסה
-                    If lblCust.Text = "שם תיק" Then
+                    If lblFile.Text = "שם תיק" Then
                         If incCloseFile.Checked Then
                             fileRs = oai.GetRecordsetToForm(FileBimshTB.Text, "Filecmb", 5, "", "", True)
                         Else
@@ -349,7 +352,7 @@ proc_exit:
                     End If
 
                 ElseIf Label1.Text = "מס תביעה" Then
-                    If lblCust.Text = "שם תיק" Then
+                    If lblFile.Text = "שם תיק" Then
                         If incCloseFile.Checked Then
                             fileRs = oai.GetRecordsetToForm(FileBimshTB.Text, "Filecmb", 7, "", "", True)
                         Else

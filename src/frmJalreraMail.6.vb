@@ -113,9 +113,12 @@ Partial Public Class frmJalreraMail
                     Try
 
                         ' The document-type and subject recordsets are loaded for the new system
-                        ' here but are not bound in this method.
+                        ' here but are not bound in this method: their lists are emptied, and fill
+                        ' from them on their next focus.
                         RsType = oai.GetRecordsetToForm("", "DocTypecmb", 0, "", "", False)
                         RsSubj = oai.GetRecordsetToForm("", "Subjectcmb", 0, "", "", False)
+                        DocTypecmb.Items.Clear()
+                        arrSubSubj = New ArrayList
 
                     Catch ex As Exception
 
@@ -142,6 +145,10 @@ Partial Public Class frmJalreraMail
                     RemoveHandler editCombo.SelectedIndexChanged, AddressOf comboBox_SelectedIndexChanged
                     AddHandler editCombo.SelectedIndexChanged, AddressOf comboBox_SelectedIndexChanged
                 End If
+            Else
+                ' The same control edits the other combo columns, where it must not keep the
+                ' handler.
+                RemoveHandler DirectCast(e.Control, ComboBox).SelectedIndexChanged, AddressOf comboBox_SelectedIndexChanged
             End If
         End If
     End Sub
@@ -176,7 +183,8 @@ Partial Public Class frmJalreraMail
 
 
                     colsubsubj.DataSource = Nothing
-                    colsubsubj.Items.Clear()
+                    ' Clearing the column's items would clear every row's list, so only shared items are.
+                    If colsubsubj.Items.Count > 0 Then colsubsubj.Items.Clear()
                     cell3.Items.Clear()
                     RsSubSubj = New ADODB.Recordset
                     ' The chosen subject value is passed as the filter, so only its sub-subjects

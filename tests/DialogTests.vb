@@ -66,6 +66,8 @@ Public Class DialogTests
                  Enter(Find(Of ComboBox)(f, "Custcmb"), "ישראל")
                  Assert.Equal("100", Values(Find(Of ComboBox)(f, "Custcmb")))
                  Assert.Equal("100-1", Find(Of ComboBox)(f, "Filecmb").SelectedValue)
+                 ' The first file, chosen with the customer, brings its linked folders.
+                 Assert.Equal("A1", Values(Find(Of ComboBox)(f, "ComboBox1")))
                  ' With closed files, and by number.
                  Find(Of CheckBox)(f, "incCloseFile").Checked = True
                  Raise(Find(Of Label)(f, "lblCust"), "OnClick", EventArgs.Empty)
@@ -119,6 +121,14 @@ Public Class DialogTests
                  Raise(kind, "OnClick", EventArgs.Empty)
                  Enter(Find(Of TextBox)(f, "FileBimshTB"), "CL-9")
                  Assert.Equal("100-1", Find(Of ComboBox)(f, "Filecmb").SelectedValue)
+                 ' The file label orders the files found by name or by number.
+                 Raise(kind, "OnClick", EventArgs.Empty)
+                 Find(Of CheckBox)(f, "incCloseFile").Checked = True
+                 Enter(Find(Of TextBox)(f, "FileBimshTB"), "-01")
+                 Assert.Equal("100-2", Find(Of ComboBox)(f, "Filecmb").SelectedValue)
+                 Raise(Find(Of Label)(f, "lblFile"), "OnClick", EventArgs.Empty)
+                 Enter(Find(Of TextBox)(f, "FileBimshTB"), "-01")
+                 Assert.Equal("100-1", Find(Of ComboBox)(f, "Filecmb").SelectedValue)
              End Sub)
     End Sub
 
@@ -126,15 +136,34 @@ Public Class DialogTests
     Public Sub ListsDocumentTypesSubjectsAndSubSubjects()
         OnUi(Sub()
                  Dim office As New TestOffice
-                 office.SelectMail("m", "s")
+                 office.SelectMail("m", "s", "a.pdf", "b.txt")
                  Dim d As Dialogs = Nothing
                  Dim f = Open(office, d)
-                 Raise(Find(Of ComboBox)(f, "DocTypecmb"), "OnGotFocus", EventArgs.Empty)
-                 Assert.Equal("חוזה,מכתב", Values(Find(Of ComboBox)(f, "DocTypecmb")))
+                 Dim types = Find(Of ComboBox)(f, "DocTypecmb")
+                 Raise(types, "OnGotFocus", EventArgs.Empty)
+                 types.SelectedIndex = 1
+                 Raise(types, "OnGotFocus", EventArgs.Empty)
+                 Assert.Equal("חוזה,מכתב", Values(types))
+                 Assert.Equal("מכתב", types.Text)
+                 ' The first subject is chosen as the list is filled, and brings its sub-subjects.
                  Dim subjects = Find(Of ComboBox)(f, "Subjectcmb")
                  Raise(subjects, "OnGotFocus", EventArgs.Empty)
-                 Pick(subjects, 0)
                  Assert.Equal("דיון מוקדם,הוכחות", Values(Find(Of ComboBox)(f, "TatSbjcmb")))
+                 ' Per attachment row: a subject fills that row's sub-subjects alone.
+                 Dim grid = Find(Of DataGridView)(f, "AttchDataGrid")
+                 For Each r As DataGridViewRow In grid.Rows
+                     grid.CurrentCell = r.Cells(3)
+                     grid.BeginEdit(True)
+                     Pick(DirectCast(grid.EditingControl, ComboBox), 0)
+                     grid.EndEdit()
+                 Next
+                 Assert.All(grid.Rows.Cast(Of DataGridViewRow)(), Sub(r) Assert.Equal(2, DirectCast(r.Cells(4), DataGridViewComboBoxCell).Items.Count))
+                 ' Another system brings its own types and subjects.
+                 Find(Of ComboBox)(f, "cbSystem").SelectedValue = "02"
+                 Raise(types, "OnGotFocus", EventArgs.Empty)
+                 Assert.Equal("חוות דעת", Values(types))
+                 Raise(subjects, "OnGotFocus", EventArgs.Empty)
+                 Assert.Equal("S3", Values(subjects))
              End Sub)
     End Sub
 

@@ -19,7 +19,19 @@ Public Class PaneTests
                  Dim office As New TestOffice
                  Dim pane = OpenPane(office)
                  Using d As New Dialogs(pane)
+                     ' The first file, chosen with the customer, brings its linked folders.
+                     Enter(Find(Of ComboBox)(pane, "Custcmb"), "ישראל")
+                     Assert.Equal("A1", Values(Find(Of ComboBox)(pane, "ComboBox1")))
+                     ' The file label orders files found by civil number by name.
+                     Find(Of CheckBox)(pane, "incCloseFile").Checked = True
+                     Enter(Find(Of TextBox)(pane, "FileBimshTB"), "-01")
+                     Assert.Equal("100-2", Find(Of ComboBox)(pane, "Filecmb").SelectedValue)
+                     Find(Of CheckBox)(pane, "incCloseFile").Checked = False
+                     Click(pane, "Button2")
                      ChooseFile(pane)
+                     Dim types = Find(Of ComboBox)(pane, "DocTypecmb")
+                     Raise(types, "OnGotFocus", EventArgs.Empty)
+                     Assert.Equal("חוזה,מכתב", Values(types))
                      Find(Of TextBox)(pane, "Descrtxt").Text = "מכתב ללקוח"
                      Find(Of TextBox)(pane, "txttobox").Text = "ישראל"
                      Pick(Find(Of ComboBox)(pane, "ComboBox1"), 0)
@@ -27,6 +39,7 @@ Public Class PaneTests
                      Dim mail As New Outlook.MailItem With {.Subject = "עדכון", .SenderName = "דנה"}
                      Send(office, pane, mail)
                      Assert.Equal("SentJalrera - עדכון", mail.Subject)
+                     Assert.True(mail.Saved)
                      Assert.Equal({"Sent Items", "פעולה הסתיימה בהצלחה"}, d.Seen)
                  End Using
                  Dim row = office.Rows("SELECT * FROM TLB035_Word_doc").Single()
