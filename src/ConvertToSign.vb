@@ -44,6 +44,8 @@ Public Class ConvertToSign
 
       If x509 Is Nothing Then
         MsgBox("לא מזהה כרטיס חכם")
+        writer.Close()
+        st.Close()
         Return False
       End If
 
@@ -142,6 +144,7 @@ Public Class ConvertToSign
 
     Catch ex As Exception
       MsgBox(ex.Message)
+      writer.Close()
       Return False
     End Try
 

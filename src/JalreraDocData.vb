@@ -383,14 +383,14 @@ Public Class JalreraDocData
                             ElseIf itemType = 11 Then
                                 MeetingItemDD.SaveAs(oai.win4groupdir.Substring(0, 1) & ":" & Location.Substring(7, Location.Length - 7) & "\" & DocNo & "." & extenFile, Outlook.OlSaveAsType.olMSG)
                             ElseIf itemType = 13 Then
-                                oai.eApp.ActiveWorkbook.SaveAs(oai.win4groupdir & Location & "\" & DocNo & "." & extenFile, 51, , , , , Excel.XlSaveAsAccessMode.xlNoChange)
+                                oai.eApp.ActiveWorkbook.SaveAs(oai.win4groupdir.Substring(0, 1) & ":" & Location.Substring(7, Location.Length - 7) & "\" & DocNo & "." & extenFile, 51, , , , , Excel.XlSaveAsAccessMode.xlNoChange)
                             ElseIf itemType = 15 Then
                                 If System.IO.File.Exists(pathSgn.ToString()) Then
-                                    System.IO.File.Copy(pathSgn.ToString(), oai.win4groupdir & Location & "\" & DocNo & "." & extenFile)
+                                    System.IO.File.Copy(pathSgn.ToString(), oai.win4groupdir.Substring(0, 1) & ":" & Location.Substring(7, Location.Length - 7) & "\" & DocNo & "." & extenFile)
                                 End If
                             End If
                             If Not IsNothing(fx) Then
-                                Me.fx.setlocation(oai.win4groupdir & Location & "\" & DocNo & "." & extenFile)
+                                Me.fx.setlocation(oai.win4groupdir.Substring(0, 1) & ":" & Location.Substring(7, Location.Length - 7) & "\" & DocNo & "." & extenFile)
                             End If
                         Else
                             If itemType = 1 Then
@@ -605,6 +605,7 @@ Public Class JalreraDocData
                                 lerLink = docno.ToString
                             End If
                         End If
+                        objRs.Close()
                     Else
                         If oai.codbc = True Then
                             lerLink = f_get_last_document(CLng(objCreditRs.Fields("Credit").Value) + 1)
@@ -699,7 +700,8 @@ Public Class JalreraDocData
 
                 End If
             Else
-                docno = CLng(objRs.Fields("MaxNo").Value) + 1
+                ' No row for a new account or file: its numbering starts at 1.
+                docno = 1
                 DocNoZer = "1"
                 resultStr = "0000001"
             End If
@@ -774,9 +776,9 @@ startletter:
                 Case "\" : Mid(locationstr, i, 1) = "_"
             End Select
             i = i + 1
-            ' Only the first 12 characters are converted. Past that a message is shown and the
-            ' rest of the string is left unchanged.
-            If i > 12 Then
+            ' Only the first 12 characters are converted. When more follow, a message is shown
+            ' and the rest of the string is left unchanged.
+            If i > 12 And i <= n Then
                 MsgBox("תקלה בהמרת שם מחיצה")
                 Exit Do
             End If
@@ -1248,7 +1250,7 @@ startletter:
                 Case "\" : Mid(locationstr, i, 1) = "_"
             End Select
             i = i + 1
-            If i > 12 Then
+            If i > 12 And i <= n Then
                 MsgBox("תקלה בהמרת שם מחיצה")
                 Exit Do
             End If
@@ -1267,6 +1269,7 @@ startletter:
         Dim rstGetrdocno As ADODB.Recordset
         Dim maxdocno As String
         Dim a As Integer
+        Dim tries As Integer
         ' Counter rows in TLB035_Help are marked by these all-nines account and file values. Each
         ' number handed out adds one more row, and the largest Doc_No_35 among them is the last
         ' number used.
@@ -1278,8 +1281,9 @@ startletter:
         If Credit_Recordset.EOF = False Then
             Credit_Recordset.MoveFirst()
             ' Takes the larger of the caller's candidate and the stored maximum plus one, so a
-            ' number already recorded here is not issued again.
-            If CDbl(Credit_Recordset.Fields("mx").Value) < CDbl(maxnum) Then
+            ' number already recorded here is not issued again. With no counter rows yet the
+            ' maximum is null and the candidate is taken.
+            If IsDBNull(Credit_Recordset.Fields("mx").Value) OrElse CDbl(Credit_Recordset.Fields("mx").Value) < CDbl(maxnum) Then
                 maxdocno = maxnum
                 For a = maxnum.Length To 6
                     maxdocno = "0" + maxdocno
@@ -1312,8 +1316,10 @@ startletter:
         Exit Function
 ' Any runtime error lands here. maxdocno is raised by one and written into the pending row, and
 ' Resume reruns the statement that failed, so a number rejected by Update is retried with the next
-' one.
+' one. An error that a hundred numbers do not cure goes on to the caller.
 lerError:
+        tries += 1
+        If tries > 100 Then Err.Raise(Err.Number, , Err.Description)
         maxdocno = CStr(CDbl(maxdocno) + 1)
         For a = maxdocno.Length To 6
             maxdocno = "0" + maxdocno

@@ -112,10 +112,14 @@ Public Class DataTests
         OnUi(Sub()
                  Dim office As New TestOffice
                  office.Addin.codbc = True
-                 office.Exec("INSERT INTO TLB035_Help VALUES ('9999999999999999','9999999999999999999999999','0000100'),('100','100-1','0000101')")
-                 Assert.Equal("0000102", FileMail(office, "1")("Doc_No"))
-                 Assert.Equal("0000103", FileMail(office, "1")("Doc_No"))
-                 Assert.Equal({"0000100", "0000102", "0000103"}, office.Rows("SELECT Doc_No_35 FROM TLB035_Help WHERE Account_No_35='9999999999999999' ORDER BY 1").Select(Function(r) CStr(r("Doc_No_35"))))
+                 ' With no counter rows yet the candidate is taken.
+                 Assert.Equal("0000101", FileMail(office, "1")("Doc_No"))
+                 ' A counter row above the candidate: the next number follows it.
+                 office.Exec("INSERT INTO TLB035_Help VALUES ('9999999999999999','9999999999999999999999999','0000105'),('100','100-1','0000107')")
+                 Assert.Equal("0000106", FileMail(office, "1")("Doc_No"))
+                 ' The candidate is taken by another row: the next one is used.
+                 Assert.Equal("0000108", FileMail(office, "1")("Doc_No"))
+                 Assert.Equal({"0000101", "0000105", "0000106", "0000108"}, office.Rows("SELECT Doc_No_35 FROM TLB035_Help WHERE Account_No_35='9999999999999999' ORDER BY 1").Select(Function(r) CStr(r("Doc_No_35"))))
              End Sub)
     End Sub
 
