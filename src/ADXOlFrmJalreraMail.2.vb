@@ -32,9 +32,8 @@ Partial Public Class ADXOlFrmJalreraMail
         Catch ex As Exception
             MsgBox(ex.Message & " SetCheckMustFields - setdfn")
         End Try
-        ' If any setting value is not convertible by CBool, the exception is swallowed here and
-        ' the remaining checks are skipped. The result keeps whatever was decided before the
-        ' failing field.
+        ' If any setting value is not convertible by CBool, the exception is shown here, the
+        ' remaining checks are skipped and the check fails.
         Try
             If Not IsDBNull(oai.dcfn.Fields("MustDocType")) AndAlso oai.dcfn.Fields("MustDocType").Value.ToString <> "" AndAlso CBool(oai.dcfn.Fields("MustDocType").Value.ToString) Then 'יש דרישת סוג מסמך
                 If OperationType = 1 Then
@@ -103,6 +102,8 @@ Partial Public Class ADXOlFrmJalreraMail
 
                 End If
         Catch ex As Exception
+            MsgBox(ex.Message & " SetCheckMustFields")
+            SetCheckMustFields = False
         End Try
         If myMsg <> "" Then
             MsgBox(myMsg, MsgBoxStyle.Critical, "מערכת ניהול משרד")
@@ -359,7 +360,8 @@ Partial Public Class ADXOlFrmJalreraMail
                     MsgBox(ex.Message & " oai - Filecmb_KeyDown")
                 End Try
                 Try
-                    If Not fileRs.EOF Then
+                    ' Text typed without a chosen customer runs no query and leaves fileRs unopened.
+                    If fileRs.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not fileRs.EOF Then
                         fileRs.MoveFirst()
                         Do Until fileRs.EOF
                             arrFile.Add(New ArrayRec5(fileRs.Fields("Description").Value.ToString, _
@@ -416,7 +418,8 @@ Partial Public Class ADXOlFrmJalreraMail
                     End If
                 End If
             Catch ex As Exception
-
+                MsgBox(ex.Message & " - Filecmb_SelectedIndexChanged")
+                custRs = New ADODB.Recordset
             End Try
             Try
                 If Not custRs.EOF Then
@@ -501,7 +504,8 @@ Partial Public Class ADXOlFrmJalreraMail
                     End If
                 End If
             Catch ex As Exception
-
+                MsgBox(ex.Message & " - Filecmb_SelectedIndexChanged")
+                custRs = New ADODB.Recordset
             End Try
             Try
                 If Not custRs.EOF Then
@@ -632,11 +636,11 @@ Partial Public Class ADXOlFrmJalreraMail
                     End If
                     RsPayee.Close()
                     RsPayee = Nothing
-                    ' Called even when no lawyer was found, with an empty account. Any error skips
-                    ' this call silently.
+                    ' Called even when no lawyer was found, with an empty account. Any error is
+                    ' shown and skips this call.
                     SetWorkerToSendMsg(myAccount)
                 Catch ex As Exception
-
+                    MsgBox(ex.Message & " - Filecmb_SelectedIndexChanged")
                 End Try
 
             End If

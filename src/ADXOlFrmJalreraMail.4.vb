@@ -20,8 +20,8 @@ Partial Public Class ADXOlFrmJalreraMail
 
     ''' <summary>
     ''' Reloads accounts and the document type and subject recordsets only when the chosen system
-    ''' differs from oai.currSys or changedatabase forces it. Every error is swallowed, so a failed
-    ''' step leaves the lists partly reloaded.
+    ''' differs from oai.currSys or changedatabase forces it. Only a failed account fetch is shown;
+    ''' a failed step leaves the lists partly reloaded.
     ''' </summary>
     Private Sub changeSystemFile()
         Dim currentSysIndex As Integer
@@ -56,7 +56,7 @@ Partial Public Class ADXOlFrmJalreraMail
                         arrAccount = New ArrayList
                         accountRs = oai.GetRecordsetToForm("", "AccountCmb", 1, "", "", False)
                     Catch ex As Exception
-
+                        MsgBox(ex.Message & " - changeSystemFile")
                     End Try
 
                     Try

@@ -36,7 +36,7 @@ Partial Public Class frmJalreraMail
                 If oai.dcfn.Fields("MustDocType").Value.ToString <> "" Then
                     ' Under Option Strict Off the field text is converted to Boolean here, so
                     ' "True" or any nonzero number marks the field as required. Text that does not
-                    ' convert throws into the outer Catch, and every later check is skipped.
+                    ' convert throws into the outer Catch, which shows it and fails the check.
                     If oai.dcfn.Fields("MustDocType").Value.ToString Then
                         If OperationType = 1 Then
                             lbltype.ForeColor = Color.Red
@@ -131,6 +131,8 @@ Partial Public Class frmJalreraMail
             End If
 
         Catch ex As Exception
+            MsgBox(ex.Message & " SetCheckMustFields")
+            SetCheckMustFields = False
         End Try
 
         ' Each failing check overwrites msgErr, so only the last failure is reported, and only
@@ -395,7 +397,8 @@ Partial Public Class frmJalreraMail
                     MsgBox(ex.Message & " oai - Filecmb_KeyDown")
                 End Try
                 Try
-                    If Not fileRs.EOF Then
+                    ' Text typed without a chosen customer runs no query and leaves fileRs unopened.
+                    If fileRs.State = ADODB.ObjectStateEnum.adStateOpen AndAlso Not fileRs.EOF Then
                         fileRs.MoveFirst()
                         Do While Not fileRs.EOF
                             arrFile.Add(New ArrayRec5(fileRs.Fields("Description").Value.ToString, fileRs.Fields("FrmtFileNo").Value.ToString, fileRs.Fields("File_No").Value.ToString, "", ""))
@@ -448,6 +451,8 @@ Partial Public Class frmJalreraMail
                     End If
                 End If
             Catch ex As Exception
+                MsgBox(ex.Message & " - Filecmb_SelectedIndexChanged")
+                custRs = New ADODB.Recordset
             End Try
             Try
                 If Not custRs.EOF Then
@@ -530,6 +535,8 @@ Partial Public Class frmJalreraMail
                             End If
                         End If
                     Catch ex As Exception
+                        MsgBox(ex.Message & " - Filecmb_SelectedIndexChanged")
+                        custRs = New ADODB.Recordset
                     End Try
                     Try
                         If Not custRs.EOF Then
@@ -651,11 +658,12 @@ Partial Public Class frmJalreraMail
                     End If
                     Rs.Close()
                     Rs = Nothing
-                    ' Not reached if the query throws. The error is swallowed and the notification
+                    ' Not reached if the query throws. The error is shown and the notification
                     ' recipient is left unchanged.
                     SetWorkerToSendMsg(AccNo)
 
                 Catch ex As Exception
+                    MsgBox(ex.Message & " - Filecmb_SelectedIndexChanged")
 
                 End Try
 

@@ -133,8 +133,7 @@ Partial Class frmJalreraMail
                 End If
 
                 ' A single Try wraps the whole loop. One failing attachment stops all later ones
-                ' without a message, attachments already filed stay filed, and the success message
-                ' at the end is still shown.
+                ' with its error, attachments already filed stay filed, and the form stays open.
                 Try ''save all the attachments
                     ' Grid row i matches Attachments.Item(i + 1), because the Outlook collection
                     ' is 1-based. The grid must therefore hold one row per attachment, in the same
@@ -226,7 +225,9 @@ Partial Class frmJalreraMail
 
                     Next
                 Catch ex As Exception
-
+                    MsgBox(ex.Message)
+                    Me.Cursor = cur1
+                    Exit Sub
                 End Try
 
             Else
@@ -278,6 +279,7 @@ Partial Class frmJalreraMail
                 End If
 
                 ''save all the attachments
+                Try
                 For i = 0 To CType(oMI, Outlook.MailItem).Attachments.Count - 1
                     DocTypeDoc = "" : SubjectDoc = "" : TatSbjDoc = "" : DescriptionDoc = ""
                     ToTextBox = ""
@@ -335,6 +337,11 @@ Partial Class frmJalreraMail
 
 
                 Next
+                Catch ex As Exception
+                    MsgBox(ex.Message)
+                    Me.Cursor = cur1
+                    Exit Sub
+                End Try
             End If
             ' Marking happens only after every filing call of this click. The prefix is added
             ' again on every click, so filing the same mail twice gives "SAVEDMIS - SAVEDMIS -
@@ -1011,15 +1018,16 @@ Partial Class frmJalreraMail
                 olSelection = Nothing
                 MyItem = Nothing
             Catch ex As Exception
-                ' An exception stops all remaining selected items. Items already filed or marked
-                ' stay so.
+                ' An exception stops all remaining selected items, and the form stays open. Items
+                ' already filed or marked stay so.
                 MsgBox(Err.Description)
+                Me.Cursor = cur1
+                Exit Sub
             End Try
 
         End If   ''end of use selected item
 
-        ' The cursor is restored and the success message is shown whenever execution gets here,
-        ' including after failures that were swallowed above.
+        ' The cursor is restored and the success message is shown whenever execution gets here.
         Me.Cursor = cur1
         Try
             MsgBox("פעולה הסתיימה בהצלחה", 0, "משפטית")

@@ -68,12 +68,12 @@ Partial Public Class frmJalreraMail
 
                         arrAccount = New ArrayList
 
-                        ' If this call throws, the exception is swallowed and accountRs keeps its
+                        ' If this call throws, the exception is shown and accountRs keeps its
                         ' earlier value. The next block then reads that value or fails inside its
                         ' own Try.
                         accountRs = oai.GetRecordsetToForm("", "AccountCmb", 1, "", "", False)
                     Catch ex As Exception
-
+                        MsgBox(ex.Message & " - changeSystemFile")
                     End Try
                     Try
                         If accountRs.EOF = False Then
@@ -264,8 +264,8 @@ Partial Public Class frmJalreraMail
                     Me.Cursor = cr1
                     Exit Sub
                 End If
-                ' Any exception inside this loop ends it and skips the remaining attachments
-                ' without a message. The success message at the end is still shown.
+                ' Any exception inside this loop ends it and skips the remaining attachments with
+                ' its message, and the form stays open.
                 Try
                     ' Grid rows are numbered from 0 and Outlook attachments from 1, so row iAttCnt
                     ' describes attachment iAttCnt + 1. The grid must list the attachments in the
@@ -441,7 +441,9 @@ Partial Public Class frmJalreraMail
                         End If
                     Next
                 Catch ex As Exception
-
+                    MsgBox(ex.Message)
+                    Me.Cursor = cr1
+                    Exit Sub
                 End Try
 
 
@@ -489,6 +491,7 @@ Partial Public Class frmJalreraMail
 
                 ' After the message is filed, each ticked attachment is filed with the same rules
                 ' as the attachment-only path, including signing PDFs.
+                Try
                 For iAttCnt = 0 To oMI.Attachments.Count - 1
 
                     s1 = ""
@@ -639,6 +642,11 @@ Partial Public Class frmJalreraMail
 
                     End If
                 Next
+                Catch ex As Exception
+                    MsgBox(ex.Message)
+                    Me.Cursor = cr1
+                    Exit Sub
+                End Try
 
 
 #End Region

@@ -172,8 +172,8 @@ Partial Public Class frmJalreraMail
                 End If
 
 
-                ' An exception on any attachment ends the loop, and later ticked attachments are
-                ' skipped without a message.
+                ' An exception on any attachment ends the loop with its message, later ticked
+                ' attachments are skipped, and the form stays open.
                 Try
                     ' Grid row cnt is paired with Attachments.Item(cnt + 1) because the grid is
                     ' 0-based and the Outlook collection is 1-based. The grid must therefore hold
@@ -275,7 +275,9 @@ Partial Public Class frmJalreraMail
                     Next
 
                 Catch ex As Exception
-
+                    MsgBox(ex.Message)
+                    Me.Cursor = curcusor
+                    Exit Sub
                 End Try
 
                 Try
@@ -430,6 +432,7 @@ Partial Public Class frmJalreraMail
                     st = st & "<p>תאור " & FaxProperties.getdescription & "</p>"
                     st = st & "<p>שם קלדן " & FaxProperties.getkaldan & "</p>"
                     st = st & "<p>" & myItem3.HTMLBody & "</p>"
+                    myItem3.HTMLBody = st
                     myItem3.To = FaxProperties.getemployee
 
 
@@ -446,6 +449,7 @@ Partial Public Class frmJalreraMail
 
                 ' Unlike the attachments-only loop, this one neither updates FaxProperties per
                 ' attachment nor sends a notice per attachment.
+                Try
                 For cnt = 0 To CType(oMI.Attachments.Count - 1, Integer)
                     c = ""
                     c1 = ""
@@ -500,6 +504,11 @@ Partial Public Class frmJalreraMail
                         End If
                     End If
                 Next
+                Catch ex As Exception
+                    MsgBox(ex.Message)
+                    Me.Cursor = curcusor
+                    Exit Sub
+                End Try
 
             End If
             ' Runs after whichever of the three branches filed the mail, so the filing used the

@@ -27,7 +27,7 @@ Partial Public Class frmJalreraMail
             str = str + "<p>תאור " + FaxProperties.getdescription + "</p>"
             str = str + "<p>שם קלדן " + FaxProperties.getkaldan + "</p>"
             If oai.FaxAsLink Then
-                str = str + "קישור " + "<p><a Href = file://" + FaxProperties.getlocation + " target = new>" + FaxProperties.getlocation + "</a></p>"
+                str = str + "קישור " + "<p><a Href = ""file://" + FaxProperties.getlocation + """ target = new>" + FaxProperties.getlocation + "</a></p>"
             Else
                 oMailItem.Attachments.Add(FaxProperties.getlocation)
             End If
@@ -141,6 +141,7 @@ Partial Public Class frmJalreraMail
 
         Catch ex As Exception
             MsgBox(ex.Message)
+            If CustRs IsNot Nothing AndAlso CustRs.State = ObjectStateEnum.adStateOpen Then CustRs.Close()
         End Try
 
     End Function
@@ -261,8 +262,8 @@ Partial Public Class frmJalreraMail
                     End Try
                     DocData.setFX(FaxProperties)
                 End If
-                ' Any failure inside this block ends the loop without a message. Attachments after
-                ' the failing one are not filed.
+                ' Any failure inside this block ends the loop with its message, and the form stays
+                ' open. Attachments after the failing one are not filed.
                 Try
                     Dim aa As String
                     Dim bb As String
@@ -352,6 +353,9 @@ Partial Public Class frmJalreraMail
                         End If
                     Next
                 Catch ex As Exception
+                    MsgBox(ex.Message)
+                    Me.Cursor = cur
+                    Exit Sub
                 End Try
             Else
                 ' With neither option checked, both the mail and the attachments are filed. Both
@@ -398,6 +402,7 @@ Partial Public Class frmJalreraMail
                 Dim ff As String
 
                 Dim i, j As Integer
+                Try
                 For i = 0 To oMI.Attachments.Count - 1
                     bb = ""
                     cc = ""
@@ -455,6 +460,11 @@ Partial Public Class frmJalreraMail
                     End If
 
                 Next
+                Catch ex As Exception
+                    MsgBox(ex.Message)
+                    Me.Cursor = cur
+                    Exit Sub
+                End Try
             End If
 
             Try
