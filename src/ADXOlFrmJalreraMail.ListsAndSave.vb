@@ -11,8 +11,8 @@ Partial Public Class ADXOlFrmJalreraMail
 
         tatRs = New ADODB.Recordset
 
-        ' 13 is Enter. Only Enter starts the sub-file search.
-        If e.KeyValue = 13 Then ' בדיקה שהלחיצה היא אנטר
+        ' Only Enter starts the sub-file search.
+        If e.KeyValue = Keys.Enter Then ' בדיקה שהלחיצה היא אנטר
 
             Try
                 ' DataSource must be cleared before Items.Clear. Windows Forms does not allow
@@ -298,7 +298,7 @@ exit_function:
         ' The search mode is set by Label1 and lblFile together: civil file 3 or 4, policy 5 or 6,
         ' claim 7 or 8. The lower number is used when lblFile reads "שם תיק". The state of
         ' incCloseFile goes in as the last argument.
-        If e.KeyValue = 13 Then
+        If e.KeyValue = Keys.Enter Then
 
             ' Button3_Click unchecks this again when it clears the results.
             searchPos.Checked = True

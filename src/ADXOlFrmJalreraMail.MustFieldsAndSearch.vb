@@ -139,7 +139,7 @@ Partial Public Class ADXOlFrmJalreraMail
         ' If the lookup throws, custRs stays this unopened recordset. Reading EOF on it below then
         ' fails and shows the second message instead of filling the list.
         custRs = New ADODB.Recordset
-        If e.KeyValue = 13 Then
+        If e.KeyValue = Keys.Enter Then
             ' Enter in the customer box ends the reverse mode, where the file is picked first and
             ' its customer is filled in.
             If searchPos.Checked = True Then searchPos.Checked = False
@@ -300,7 +300,7 @@ Partial Public Class ADXOlFrmJalreraMail
     ''' </summary>
     Private Sub Filecmb_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Filecmb.KeyDown
         fileRs = New ADODB.Recordset
-        If e.KeyValue = 13 Then
+        If e.KeyValue = Keys.Enter Then
             If Filecmb.SelectedIndex > -1 Then
                 If oai.TatFlag Then
 

@@ -142,36 +142,34 @@ Partial Public Class ADXOlFrmJalreraMail
     ''' either one changes, not on every repeated index event.
     ''' </summary>
     Private Sub comboBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs)
-        Dim comboBox1 As ComboBox = TryCast(sender, ComboBox)
-        Dim SEtne As System.Type
-        Dim varTemp As Long = AttchDataGrid.CurrentRow.Index
-        SEtne = GetType(Long)
-        Dim cboSbuject As DataGridViewComboBoxCell
-        Dim isChange As Boolean = False
+        Dim editCombo As ComboBox = TryCast(sender, ComboBox)
+        Dim iRec As Long = AttchDataGrid.CurrentRow.Index
+        Dim subSubjectCell As DataGridViewComboBoxCell
+        Dim isSubjChng As Boolean = False
 
-        If comboBox1.SelectedIndex > -1 Then
+        If editCombo.SelectedIndex > -1 Then
             Try
-                If varTemp <> rowTemp Then
-                    isChange = True
-                    rowTemp = varTemp
-                    subjTemp = comboBox1.SelectedValue
-                ElseIf subjTemp <> comboBox1.SelectedValue Then
-                    isChange = True
-                    subjTemp = comboBox1.SelectedValue
+                If iRec <> rowTemp Then
+                    isSubjChng = True
+                    rowTemp = iRec
+                    subjTemp = editCombo.SelectedValue
+                ElseIf subjTemp <> editCombo.SelectedValue Then
+                    isSubjChng = True
+                    subjTemp = editCombo.SelectedValue
                 End If
 
             Catch ex As Exception
 
             End Try
-            If isChange Then
+            If isSubjChng Then
                 ' Items go on the cell, not the column, so each row keeps a sub-subject list for
                 ' its own subject.
-                cboSbuject = AttchDataGrid.Rows(varTemp).Cells(4)
+                subSubjectCell = AttchDataGrid.Rows(iRec).Cells(4)
                 Try
                     colsubsubj.DataSource = Nothing
                     ' Clearing the column's items would clear every row's list, so only shared items are.
                     If colsubsubj.Items.Count > 0 Then colsubsubj.Items.Clear()
-                    cboSbuject.Items.Clear()
+                    subSubjectCell.Items.Clear()
 
                     RsSubSubj = New ADODB.Recordset
                     RsSubSubj = oai.GetRecordsetToForm("", "TatSbjcmb", 0, subjTemp, "", False)
@@ -179,7 +177,7 @@ Partial Public Class ADXOlFrmJalreraMail
                         RsSubSubj.MoveFirst()
                         While RsSubSubj.EOF = False
 
-                            cboSbuject.Items.Add(RsSubSubj.Fields("SubDescription").Value.ToString)
+                            subSubjectCell.Items.Add(RsSubSubj.Fields("SubDescription").Value.ToString)
                             RsSubSubj.MoveNext()
                         End While
                         ' Rewinds so any later read of RsSubSubj starts at the first row.

@@ -3,7 +3,7 @@ Imports System.Security.Cryptography.X509Certificates
 Imports System.Security.Cryptography
 
 Public Class ConvertToSign
-  Public Function SignPDF(ByVal lawerID As String, ByVal FullPDFPath As String, ByVal SignDocPath As String, ByVal DocumentOriginNameWithoutExt As String, ByVal DocumentExtension As String) As Boolean
+  Public Function SignPDF(ByVal lawyerID As String, ByVal FullPDFPath As String, ByVal SignDocPath As String, ByVal DocumentOriginNameWithoutExt As String, ByVal DocumentExtension As String) As Boolean
     Try
       If IO.File.Exists(SignDocPath) Then
         IO.File.Delete(SignDocPath)
@@ -18,7 +18,7 @@ Public Class ConvertToSign
 
     'Select a certificate
     Dim scollection As X509Certificate2Collection = st.Certificates
-    Dim x509 As X509Certificate2 = Nothing, x_509 As X509Certificate2
+    Dim x509 As X509Certificate2 = Nothing, candidate As X509Certificate2
 
     Dim fs = New System.IO.FileStream(FullPDFPath, IO.FileMode.Open)
     Dim arrBytes As Byte() = New Byte(fs.Length - 1) {}
@@ -29,18 +29,18 @@ Public Class ConvertToSign
 
     Try
 
-      For Each x_509 In scollection
+      For Each candidate In scollection
         Try
 
-          Dim csp As RSACryptoServiceProvider = CType(x_509.PrivateKey, RSACryptoServiceProvider)
+          Dim csp As RSACryptoServiceProvider = CType(candidate.PrivateKey, RSACryptoServiceProvider)
           Dim toSign As Byte() = System.Text.Encoding.Default.GetBytes(myString)
           Dim signature As Byte() = csp.SignData(toSign, New SHA1Managed())
-          x509 = x_509
+          x509 = candidate
           Exit For
         Catch ex As Exception
         End Try
 
-      Next x_509
+      Next candidate
 
       If x509 Is Nothing Then
         MsgBox("לא מזהה כרטיס חכם")

@@ -17,7 +17,7 @@ Partial Public Class frmJalreraMail
     ''' </summary>
     Private Sub dataLoad()
         'Data is loading after checking if the mails is single.
-        Dim t_63, t_64 As Integer
+        Dim errNum, accountIndex As Integer
         Dim itmLoop As Integer = 0
         ' Only recognised item kinds are counted, and a DocumentItem counts only when it has
         ' attachments. With several items selected, itemType and the matching item field keep the
@@ -27,7 +27,7 @@ Partial Public Class frmJalreraMail
         Dim row As Object()
 
         Try
-            t_63 = 1
+            errNum = 1
             ' A failed cast, a missing active explorer or any other error here lands in the empty
             ' Catch below, and the count stays at whatever was reached. With nothing counted, the
             ' user gets the warning and the method stops.
@@ -105,7 +105,7 @@ Partial Public Class frmJalreraMail
         Catch ex As Exception
         End Try
         'End of outlook self handling
-        t_63 = 2
+        errNum = 2
         ' This exits before the grid, SetCheckMustFields or the account list are touched.
         If numSelectedMails = 0 Then
             MsgBox("לא נבחר אימייל לשמירה!", MsgBoxStyle.Critical, "שמירת אימייל במשפטית")
@@ -118,7 +118,7 @@ Partial Public Class frmJalreraMail
             End If
         End If
         Try
-            t_63 = 3
+            errNum = 3
             If numSelectedMails = 1 Then
                 ' Any item date on or after this bound is treated as unusable, and today's date is
                 ' shown instead.
@@ -519,7 +519,7 @@ Partial Public Class frmJalreraMail
                 End If
             Catch ex As Exception
             End Try
-            t_63 = 11
+            errNum = 11
             ' This runs for any non-empty selection. Exceptions from it are not caught by an inner
             ' block, and the outer Try catches only SqlException.
             aBool = SetCheckMustFields(1)
@@ -545,9 +545,9 @@ Partial Public Class frmJalreraMail
                     Do While accountRs.EOF <> True
                         arrAccount.Add(New ArrayRec5(accountRs.Fields("Name_009").Value.ToString(), "", accountRs.Fields("Account_No").Value.ToString(), "", ""))
                         If accountRs.Fields("Account_No").Value.ToString() = oai.currAccountNo Then
-                            ' t_64 starts at 0, so when no account matches oai.currAccountNo the
+                            ' accountIndex starts at 0, so when no account matches oai.currAccountNo the
                             ' first account is selected. When several match, the last one wins.
-                            t_64 = itmLoop
+                            accountIndex = itmLoop
                         End If
                         itmLoop = itmLoop + 1
                         accountRs.MoveNext()
@@ -557,7 +557,7 @@ Partial Public Class frmJalreraMail
                     AccountCbm.ValueMember = "v3"
                     ' SelectedIndex is set only after binding, since before that the combo box has
                     ' no items.
-                    AccountCbm.SelectedIndex = t_64
+                    AccountCbm.SelectedIndex = accountIndex
                 End If
                 ' The recordset is closed even when it held no rows, and the combo box is then
                 ' left empty.

@@ -9,7 +9,7 @@ Partial Public Class frmJalreraMail
     Private Sub tatcmb_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles tatcmb.KeyDown
         tatRs = New ADODB.Recordset
         ' The search runs only on Enter; other keys leave the list as it is.
-        If e.KeyValue = 13 Then
+        If e.KeyValue = Keys.Enter Then
             Try
                 ' A bound ComboBox rejects Items.Clear, so DataSource is set to Nothing first.
                 tatcmb.DataSource = Nothing
@@ -307,7 +307,7 @@ proc_exit:
 
     Private Sub FileBimshTB_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles FileBimshTB.KeyDown
         fileRs = New ADODB.Recordset
-        If e.KeyValue = 13 Then
+        If e.KeyValue = Keys.Enter Then
             ' Marks that a search has run. Button3_Click clears it along with the lists.
             searchPos.Checked = True
             Try

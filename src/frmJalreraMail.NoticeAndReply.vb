@@ -178,8 +178,8 @@ Partial Public Class frmJalreraMail
         DocData.oai = oai
 
         ' change mouse pointer
-        Dim cur As Cursor
-        cur = Me.Cursor
+        Dim savedCursor As Cursor
+        savedCursor = Me.Cursor
         Me.Cursor = Cursors.WaitCursor
 
         Try
@@ -216,7 +216,7 @@ Partial Public Class frmJalreraMail
 
             If ImportMailBtn.Checked = True Then
                 If SetCheckMustFields(2) = False Then
-                    Me.Cursor = cur
+                    Me.Cursor = savedCursor
                     Return
                 End If
 
@@ -251,7 +251,7 @@ Partial Public Class frmJalreraMail
                 End If
             ElseIf ImportAttchBtn.Checked Then
                 If CheckMustFieldsGrid() = False Then
-                    Me.Cursor = cur
+                    Me.Cursor = savedCursor
                     Return
                 End If
                 If oai.IsSendMsg And cbMsgWorker.SelectedIndex <> -1 Then
@@ -265,28 +265,28 @@ Partial Public Class frmJalreraMail
                 ' Any failure inside this block ends the loop with its message, and the form stays
                 ' open. Attachments after the failing one are not filed.
                 Try
-                    Dim aa As String
-                    Dim bb As String
-                    Dim cc As String
-                    Dim dd As String
-                    Dim ee As String
-                    Dim ff As String
+                    Dim TypeDoc As String
+                    Dim DocTypeDoc As String
+                    Dim SubjectDoc As String
+                    Dim TatSbjDoc As String
+                    Dim DescriptionDoc As String
+                    Dim ToTextBox As String
                     Dim i, j As Integer
                     ' Grid row i must describe Attachments.Item(i + 1). Outlook collections are
                     ' 1-based, and the grid rows follow the attachment order.
                     For i = 0 To oMI.Attachments.Count - 1
-                        bb = ""
-                        cc = ""
-                        dd = ""
-                        ee = ""
-                        ff = ""
+                        DocTypeDoc = ""
+                        SubjectDoc = ""
+                        TatSbjDoc = ""
+                        DescriptionDoc = ""
+                        ToTextBox = ""
                         If AttchDataGrid.Rows(i).Cells(0).Value = True Then
                             ' Scans back to the last dot, so "report.v2.pdf" gives "pdf". A name
                             ' with no dot gives an empty extension.
                             For j = oMI.Attachments.Item(i + 1).FileName.Length - 1 To 0 Step -1
-                                aa = ""
+                                TypeDoc = ""
                                 If oMI.Attachments.Item(i + 1).FileName.Substring(j, 1) = "." Then
-                                    aa = oMI.Attachments.Item(i + 1).FileName.Substring(j + 1, oMI.Attachments.Item(i + 1).FileName.Length - 1 - j)
+                                    TypeDoc = oMI.Attachments.Item(i + 1).FileName.Substring(j + 1, oMI.Attachments.Item(i + 1).FileName.Length - 1 - j)
                                     Exit For
                                 End If
                             Next
@@ -295,57 +295,57 @@ Partial Public Class frmJalreraMail
                             ' empty-string cell also counts as Nothing in this comparison, so it
                             ' falls back to the form value too.
                             If AttchDataGrid.Rows(i).Cells(2).Value <> Nothing Then
-                                bb = AttchDataGrid.Rows(i).Cells(2).Value.ToString 'doc type
+                                DocTypeDoc = AttchDataGrid.Rows(i).Cells(2).Value.ToString 'doc type
                             Else
-                                bb = DocTypecmb.Text
+                                DocTypeDoc = DocTypecmb.Text
                             End If
                             If AttchDataGrid.Rows(i).Cells(3).Value <> Nothing Then
                                 ' FormattedValue gives the text shown in the cell rather than its
                                 ' underlying value.
-                                cc = AttchDataGrid.Rows(i).Cells(3).FormattedValue.ToString 'Subject
+                                SubjectDoc = AttchDataGrid.Rows(i).Cells(3).FormattedValue.ToString 'Subject
                             Else
-                                cc = Subjectcmb.Text
+                                SubjectDoc = Subjectcmb.Text
                             End If
 
                             If AttchDataGrid.Rows(i).Cells(4).Value <> Nothing Then
-                                dd = AttchDataGrid.Rows(i).Cells(4).Value.ToString
+                                TatSbjDoc = AttchDataGrid.Rows(i).Cells(4).Value.ToString
                             Else
-                                dd = TatSbjcmb.Text
+                                TatSbjDoc = TatSbjcmb.Text
                             End If
                             If AttchDataGrid.Rows(i).Cells(6).Value <> Nothing Then
-                                ee = AttchDataGrid.Rows(i).Cells(6).Value.ToString
+                                DescriptionDoc = AttchDataGrid.Rows(i).Cells(6).Value.ToString
                             Else
                                 ' With cbFileName checked, the attachment's file name becomes the
                                 ' description when the row has none.
                                 If cbFileName.Checked Then
-                                    ee = AttchDataGrid.Rows(i).Cells(1).Value.ToString
+                                    DescriptionDoc = AttchDataGrid.Rows(i).Cells(1).Value.ToString
                                 Else
-                                    ee = Descrtxt.Text
+                                    DescriptionDoc = Descrtxt.Text
                                 End If
                             End If
 
                             If AttchDataGrid.Rows(i).Cells(5).Value <> Nothing Then
-                                ff = AttchDataGrid.Rows(i).Cells(5).Value.ToString
+                                ToTextBox = AttchDataGrid.Rows(i).Cells(5).Value.ToString
                             Else
-                                ff = txttobox.Text
+                                ToTextBox = txttobox.Text
                             End If
 
 
                             If oai.TatFlag Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, aa, bb, cc, dd, ee, ff, AccountCbm.Text, i + 1, Date_18msk.Text)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, TypeDoc, DocTypeDoc, SubjectDoc, TatSbjDoc, DescriptionDoc, ToTextBox, AccountCbm.Text, i + 1, Date_18msk.Text)
                                 Else
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, aa, bb, cc, dd, ee, ff, AccountCbm.Text, i + 1, Date_18msk.Text)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, TypeDoc, DocTypeDoc, SubjectDoc, TatSbjDoc, DescriptionDoc, ToTextBox, AccountCbm.Text, i + 1, Date_18msk.Text)
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, aa, bb, cc, dd, ee, ff, AccountCbm.Text, i + 1, Date_18msk.Text)
+                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, TypeDoc, DocTypeDoc, SubjectDoc, TatSbjDoc, DescriptionDoc, ToTextBox, AccountCbm.Text, i + 1, Date_18msk.Text)
                             End If
                             ' In this mode a separate reminder is sent for each filed attachment.
                             If oai.IsSendMsg And cbMsgWorker.SelectedIndex <> -1 Then
                                 Dim msgtext As String
                                 msgtext = " התקבל מייל מ " + txttobox.Text
                                 msgtext = msgtext & " סימוכין " & FaxProperties.getsimuchin
-                                msgtext = msgtext & " תאור " & ee
+                                msgtext = msgtext & " תאור " & DescriptionDoc
                                 f_idkunmsg(1, msgtext, Filecmb.SelectedValue.ToString, Custcmb.SelectedValue.ToString, cbMsgWorker.SelectedValue.ToString, Now)
                             End If
 
@@ -354,18 +354,18 @@ Partial Public Class frmJalreraMail
                     Next
                 Catch ex As Exception
                     MsgBox(ex.Message)
-                    Me.Cursor = cur
+                    Me.Cursor = savedCursor
                     Exit Sub
                 End Try
             Else
                 ' With neither option checked, both the mail and the attachments are filed. Both
                 ' validations run before any save, so invalid input files nothing.
                 If SetCheckMustFields(2) = False Then
-                    Me.Cursor = cur
+                    Me.Cursor = savedCursor
                     Return
                 End If
                 If CheckMustFieldsGrid() = False Then
-                    Me.Cursor = cur
+                    Me.Cursor = savedCursor
                     Return
                 End If
                 If oai.IsSendMsg And cbMsgWorker.SelectedIndex <> -1 Then
@@ -394,75 +394,75 @@ Partial Public Class frmJalreraMail
                     f_idkunmsg(1, msgtext, Filecmb.SelectedValue.ToString, Custcmb.SelectedValue.ToString, cbMsgWorker.SelectedValue.ToString, Now)
                 End If
 
-                Dim aa As String
-                Dim bb As String
-                Dim cc As String
-                Dim dd As String
-                Dim ee As String
-                Dim ff As String
+                Dim TypeDoc As String
+                Dim DocTypeDoc As String
+                Dim SubjectDoc As String
+                Dim TatSbjDoc As String
+                Dim DescriptionDoc As String
+                Dim ToTextBox As String
 
                 Dim i, j As Integer
                 Try
                 For i = 0 To oMI.Attachments.Count - 1
-                    bb = ""
-                    cc = ""
-                    dd = ""
-                    ee = ""
-                    ff = ""
+                    DocTypeDoc = ""
+                    SubjectDoc = ""
+                    TatSbjDoc = ""
+                    DescriptionDoc = ""
+                    ToTextBox = ""
                     If AttchDataGrid.Rows(i).Cells(0).Value = True Then
                         For j = oMI.Attachments.Item(i + 1).FileName.Length - 1 To 0 Step -1
-                            aa = ""
+                            TypeDoc = ""
                             If oMI.Attachments.Item(i + 1).FileName.Substring(j, 1) = "." Then
-                                aa = oMI.Attachments.Item(i + 1).FileName.Substring(j + 1, oMI.Attachments.Item(i + 1).FileName.Length - 1 - j)
+                                TypeDoc = oMI.Attachments.Item(i + 1).FileName.Substring(j + 1, oMI.Attachments.Item(i + 1).FileName.Length - 1 - j)
                                 Exit For
                             End If
                         Next
                         If AttchDataGrid.Rows(i).Cells(2).Value <> Nothing Then
-                            bb = AttchDataGrid.Rows(i).Cells(2).Value.ToString 'doc type
+                            DocTypeDoc = AttchDataGrid.Rows(i).Cells(2).Value.ToString 'doc type
                         Else
-                            bb = DocTypecmb.Text
+                            DocTypeDoc = DocTypecmb.Text
                         End If
                         If AttchDataGrid.Rows(i).Cells(3).Value <> Nothing Then
-                            cc = AttchDataGrid.Rows(i).Cells(3).FormattedValue.ToString 'Subject
+                            SubjectDoc = AttchDataGrid.Rows(i).Cells(3).FormattedValue.ToString 'Subject
                         Else
-                            cc = Subjectcmb.Text
+                            SubjectDoc = Subjectcmb.Text
                         End If
                         If AttchDataGrid.Rows(i).Cells(4).Value <> Nothing Then
-                            dd = AttchDataGrid.Rows(i).Cells(4).Value.ToString
+                            TatSbjDoc = AttchDataGrid.Rows(i).Cells(4).Value.ToString
                         Else
-                            dd = TatSbjcmb.Text
+                            TatSbjDoc = TatSbjcmb.Text
                         End If
                         If AttchDataGrid.Rows(i).Cells(6).Value <> Nothing Then
-                            ee = AttchDataGrid.Rows(i).Cells(6).Value.ToString
+                            DescriptionDoc = AttchDataGrid.Rows(i).Cells(6).Value.ToString
                         Else
                             If cbFileName.Checked Then
-                                ee = AttchDataGrid.Rows(i).Cells(1).Value.ToString
+                                DescriptionDoc = AttchDataGrid.Rows(i).Cells(1).Value.ToString
                             Else
-                                ee = Descrtxt.Text
+                                DescriptionDoc = Descrtxt.Text
                             End If
 
                         End If
                         If AttchDataGrid.Rows(i).Cells(5).Value <> Nothing Then
-                            ff = AttchDataGrid.Rows(i).Cells(5).Value.ToString
+                            ToTextBox = AttchDataGrid.Rows(i).Cells(5).Value.ToString
                         Else
-                            ff = txttobox.Text
+                            ToTextBox = txttobox.Text
                         End If
 
                         If oai.TatFlag Then
                             If tatcmb.SelectedIndex = -1 Then
-                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, aa, bb, cc, dd, ee, ff, AccountCbm.Text, i + 1, Date_18msk.Text)
+                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, TypeDoc, DocTypeDoc, SubjectDoc, TatSbjDoc, DescriptionDoc, ToTextBox, AccountCbm.Text, i + 1, Date_18msk.Text)
                             Else
-                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, aa, bb, cc, dd, ee, ff, AccountCbm.Text, i + 1, Date_18msk.Text)
+                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, TypeDoc, DocTypeDoc, SubjectDoc, TatSbjDoc, DescriptionDoc, ToTextBox, AccountCbm.Text, i + 1, Date_18msk.Text)
                             End If
                         Else
-                            DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, aa, bb, cc, dd, ee, ff, AccountCbm.Text, i + 1, Date_18msk.Text)
+                            DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, TypeDoc, DocTypeDoc, SubjectDoc, TatSbjDoc, DescriptionDoc, ToTextBox, AccountCbm.Text, i + 1, Date_18msk.Text)
                         End If
                     End If
 
                 Next
                 Catch ex As Exception
                     MsgBox(ex.Message)
-                    Me.Cursor = cur
+                    Me.Cursor = savedCursor
                     Exit Sub
                 End Try
             End If
@@ -506,7 +506,7 @@ Partial Public Class frmJalreraMail
 
         ' The cursor is restored before closing, and the form is closed even when no mail was
         ' filed.
-        Me.Cursor = cur
+        Me.Cursor = savedCursor
 
         Try
 

@@ -15,10 +15,10 @@ Partial Class frmJalreraMail
     ''' </summary>
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         DocData.oai = oai
-        Dim cur1 As Cursor
+        Dim savedCursor As Cursor
         ' The cursor is saved here, and every early Exit Sub below puts it back before leaving. A
         ' new early exit must do the same, or the wait cursor stays on the form.
-        cur1 = Me.Cursor
+        savedCursor = Me.Cursor
         Me.Cursor = Cursors.WaitCursor
         Dim i As Integer, j As Integer
         Dim TypeDoc As String
@@ -76,7 +76,7 @@ Partial Class frmJalreraMail
                 ' False result stops the click before anything is filed.
                 retMustFields = SetCheckMustFields(2)
                 If retMustFields = False Then
-                    Me.Cursor = cur1
+                    Me.Cursor = savedCursor
                     Exit Sub
                 End If
                 If oai.IsSendMsg = True And cbMsgWorker.SelectedIndex <> -1 Then
@@ -120,7 +120,7 @@ Partial Class frmJalreraMail
                 ' The attachments-only path checks only the grid. SetCheckMustFields is not called
                 ' here.
                 If CheckMustFieldsGrid() = False Then
-                    Me.Cursor = cur1
+                    Me.Cursor = savedCursor
                     Exit Sub
                 End If
                 If oai.IsSendMsg = True And cbMsgWorker.SelectedIndex <> -1 Then
@@ -138,7 +138,7 @@ Partial Class frmJalreraMail
                     ' Grid row i matches Attachments.Item(i + 1), because the Outlook collection
                     ' is 1-based. The grid must therefore hold one row per attachment, in the same
                     ' order.
-                    For i = 0 To CType(oMI, Outlook.MailItem).Attachments.Count - 1
+                    For i = 0 To oMI.Attachments.Count - 1
                         ' These values are reset for every row so no value from the previous row
                         ' leaks in. TypeDoc is not reset here; it is reset inside the extension
                         ' loop.
@@ -149,10 +149,10 @@ Partial Class frmJalreraMail
                             ' follows it. "report.final.pdf" gives "pdf", "notes" gives "", and
                             ' "file." gives "". For a zero-length name the loop body never runs,
                             ' so TypeDoc keeps its earlier value.
-                            For j = CType(oMI, Outlook.MailItem).Attachments.Item(i + 1).FileName.Length - 1 To 0 Step -1
+                            For j = oMI.Attachments.Item(i + 1).FileName.Length - 1 To 0 Step -1
                                 TypeDoc = ""
-                                If CType(oMI, Outlook.MailItem).Attachments.Item(i + 1).FileName.Substring(j, 1) = "." Then
-                                    TypeDoc = CType(oMI, Outlook.MailItem).Attachments.Item(i + 1).FileName.Substring(j + 1, (CType(oMI, Outlook.MailItem).Attachments.Item(i + 1).FileName.Length - 1) - j)
+                                If oMI.Attachments.Item(i + 1).FileName.Substring(j, 1) = "." Then
+                                    TypeDoc = oMI.Attachments.Item(i + 1).FileName.Substring(j + 1, (oMI.Attachments.Item(i + 1).FileName.Length - 1) - j)
                                     Exit For
                                 End If
                             Next
@@ -226,7 +226,7 @@ Partial Class frmJalreraMail
                     Next
                 Catch ex As Exception
                     MsgBox(ex.Message)
-                    Me.Cursor = cur1
+                    Me.Cursor = savedCursor
                     Exit Sub
                 End Try
 
@@ -238,11 +238,11 @@ Partial Class frmJalreraMail
                 retMustFields = SetCheckMustFields(2)
                 If retMustFields = False Then
 
-                    Me.Cursor = cur1
+                    Me.Cursor = savedCursor
                     Exit Sub
                 End If
                 If CheckMustFieldsGrid() = False Then
-                    Me.Cursor = cur1
+                    Me.Cursor = savedCursor
                     Exit Sub
                 End If
 
@@ -280,14 +280,14 @@ Partial Class frmJalreraMail
 
                 ''save all the attachments
                 Try
-                For i = 0 To CType(oMI, Outlook.MailItem).Attachments.Count - 1
+                For i = 0 To oMI.Attachments.Count - 1
                     DocTypeDoc = "" : SubjectDoc = "" : TatSbjDoc = "" : DescriptionDoc = ""
                     ToTextBox = ""
                     If AttchDataGrid.Rows(i).Cells(0).Value = True Then
-                        For j = CType(oMI, Outlook.MailItem).Attachments.Item(i + 1).FileName.Length - 1 To 0 Step -1
+                        For j = oMI.Attachments.Item(i + 1).FileName.Length - 1 To 0 Step -1
                             TypeDoc = ""
-                            If CType(oMI, Outlook.MailItem).Attachments.Item(i + 1).FileName.Substring(j, 1) = "." Then
-                                TypeDoc = CType(oMI, Outlook.MailItem).Attachments.Item(i + 1).FileName.Substring(j + 1, (CType(oMI, Outlook.MailItem).Attachments.Item(i + 1).FileName.Length - 1) - j)
+                            If oMI.Attachments.Item(i + 1).FileName.Substring(j, 1) = "." Then
+                                TypeDoc = oMI.Attachments.Item(i + 1).FileName.Substring(j + 1, (oMI.Attachments.Item(i + 1).FileName.Length - 1) - j)
                                 Exit For
                             End If
                         Next
@@ -339,7 +339,7 @@ Partial Class frmJalreraMail
                 Next
                 Catch ex As Exception
                     MsgBox(ex.Message)
-                    Me.Cursor = cur1
+                    Me.Cursor = savedCursor
                     Exit Sub
                 End Try
             End If
@@ -348,27 +348,27 @@ Partial Class frmJalreraMail
             ' <subject>".
             If oai.isSAVEDMIS Then
                 Try
-                    If Not CType(oMI, Outlook.MailItem).Subject Is Nothing Then
-                        If Not IsDBNull(CType(oMI, Outlook.MailItem).Subject) Then
-                            If CType(oMI, Outlook.MailItem).ToString <> "" Then
+                    If Not oMI.Subject Is Nothing Then
+                        If Not IsDBNull(oMI.Subject) Then
+                            If oMI.ToString <> "" Then
                                 ' Descrtxt is overwritten with the original subject before the
                                 ' prefix is added.
-                                Descrtxt.Text = CType(oMI, Outlook.MailItem).Subject.ToString
-                                CType(oMI, Outlook.MailItem).Subject = "SAVEDMIS - " + CType(oMI, Outlook.MailItem).Subject.ToString
+                                Descrtxt.Text = oMI.Subject.ToString
+                                oMI.Subject = "SAVEDMIS - " + oMI.Subject.ToString
                             Else
-                                CType(oMI, Outlook.MailItem).Subject = "SAVEDMIS - "
+                                oMI.Subject = "SAVEDMIS - "
                             End If
                         Else
 
-                            CType(oMI, Outlook.MailItem).Subject = "SAVEDMIS - "
+                            oMI.Subject = "SAVEDMIS - "
                         End If
 
                     Else
-                        CType(oMI, Outlook.MailItem).Subject = "SAVEDMIS - "
+                        oMI.Subject = "SAVEDMIS - "
                     End If
                     ' Save() is what persists the changed subject on the item. Any failure in
                     ' marking is swallowed.
-                    CType(oMI, Outlook.MailItem).Save()
+                    oMI.Save()
                 Catch ex As Exception
                 End Try
             End If
@@ -379,7 +379,7 @@ Partial Class frmJalreraMail
             ' The multi-item path validates with argument 5 and never checks the grid.
             retMustFields = SetCheckMustFields(5)
             If retMustFields = False Then
-                Me.Cursor = cur1
+                Me.Cursor = savedCursor
                 Exit Sub
             End If
 
@@ -387,7 +387,7 @@ Partial Class frmJalreraMail
                 ' The selection is read again from the active explorer here, not taken from
                 ' numSelectedMails.
                 oai.oApp = oai.OutlookApp
-                Dim olSelection As Outlook.Selection = CType(oai.oApp.ActiveExplorer(), Outlook.Explorer).Selection
+                Dim olSelection As Outlook.Selection = oai.oApp.ActiveExplorer().Selection
                 ' Items are walked from Count down to 1 (1-based), so they are filed in reverse
                 ' selection order. Descrtxt ends up holding the subject of the first selected item
                 ' that was marked.
@@ -399,8 +399,8 @@ Partial Class frmJalreraMail
                         MyItemDoc = CType(olSelection.Item(i), Outlook.DocumentItem)
                         ' A DocumentItem with no attachment is refused with a message, and the
                         ' loop moves on to the next item.
-                        If CType(MyItemDoc, Outlook.DocumentItem).Attachments.Count = 0 Then
-                            MsgBox("לא ניתן לשמור " + CType(MyItemDoc, Outlook.DocumentItem).Subject.ToString + "! הקובץ לא בטוח")
+                        If MyItemDoc.Attachments.Count = 0 Then
+                            MsgBox("לא ניתן לשמור " + MyItemDoc.Subject.ToString + "! הקובץ לא בטוח")
                         Else
                             DocData.documentItemDD = MyItemDoc
                             ' DocData holds one current item plus its type code, so both must be
@@ -410,10 +410,10 @@ Partial Class frmJalreraMail
                             DocData.itemType = 12
                             SubjectStr = ""
                             ToTextBox = ""
-                            If Not CType(MyItemDoc, Outlook.DocumentItem).Subject Is Nothing Then
-                                If Not IsDBNull(CType(MyItemDoc, Outlook.DocumentItem).Subject) Then
-                                    If CType(MyItemDoc, Outlook.DocumentItem).Subject.ToString <> "" Then
-                                        SubjectStr = CType(MyItemDoc, Outlook.DocumentItem).Subject.ToString
+                            If Not MyItemDoc.Subject Is Nothing Then
+                                If Not IsDBNull(MyItemDoc.Subject) Then
+                                    If MyItemDoc.Subject.ToString <> "" Then
+                                        SubjectStr = MyItemDoc.Subject.ToString
                                     Else
                                         SubjectStr = "קובץ"
                                     End If
@@ -427,10 +427,10 @@ Partial Class frmJalreraMail
                             ToTextBox = AccountCbm.Text
                             ' Same last-dot rule as for attachment names, applied to the subject:
                             ' "contract.docx" gives "docx".
-                            For j = CType(MyItemDoc, Outlook.DocumentItem).Subject.ToString.Length - 1 To 0 Step -1
+                            For j = MyItemDoc.Subject.ToString.Length - 1 To 0 Step -1
                                 TypeDoc = ""
-                                If CType(MyItemDoc, Outlook.DocumentItem).Subject.ToString.Substring(j, 1) = "." Then
-                                    TypeDoc = CType(MyItemDoc, Outlook.DocumentItem).Subject.ToString.Substring(j + 1, (CType(MyItemDoc, Outlook.DocumentItem).Subject.ToString.Length - 1) - j)
+                                If MyItemDoc.Subject.ToString.Substring(j, 1) = "." Then
+                                    TypeDoc = MyItemDoc.Subject.ToString.Substring(j + 1, (MyItemDoc.Subject.ToString.Length - 1) - j)
                                     Exit For
                                 End If
                             Next
@@ -440,34 +440,34 @@ Partial Class frmJalreraMail
                                     ' Date_18msk. Format with "dd/MM/yyyy" turns 5 March 2024 into
                                     ' "05/03/2024", but in .NET "/" is replaced by the current
                                     ' culture's date separator.
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, TypeDoc, DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(CType(MyItemDoc, Outlook.DocumentItem).CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, TypeDoc, DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(MyItemDoc.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                                 Else
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, TypeDoc, DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(CType(MyItemDoc, Outlook.DocumentItem).CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, TypeDoc, DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(MyItemDoc.CreationTime.Date, "dd/MM/yyyy").ToString)
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, TypeDoc, DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(CType(MyItemDoc, Outlook.DocumentItem).CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, TypeDoc, DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(MyItemDoc.CreationTime.Date, "dd/MM/yyyy").ToString)
                             End If
 
                             If oai.isSAVEDMIS Then
                                 Try
-                                    If Not CType(MyItemDoc, Outlook.DocumentItem).Subject Is Nothing Then
-                                        If Not IsDBNull(CType(MyItemDoc, Outlook.DocumentItem).Subject) Then
-                                            If CType(MyItemDoc, Outlook.DocumentItem).Subject.ToString <> "" Then
-                                                Descrtxt.Text = CType(MyItemDoc, Outlook.DocumentItem).Subject.ToString
+                                    If Not MyItemDoc.Subject Is Nothing Then
+                                        If Not IsDBNull(MyItemDoc.Subject) Then
+                                            If MyItemDoc.Subject.ToString <> "" Then
+                                                Descrtxt.Text = MyItemDoc.Subject.ToString
                                                 ' A non-null empty subject is left unchanged here,
                                                 ' unlike the single-mail path. A null subject
                                                 ' becomes "SAVEDMIS" without the " - ".
-                                                CType(MyItemDoc, Outlook.DocumentItem).Subject = "SAVEDMIS - " + CType(MyItemDoc, Outlook.DocumentItem).Subject.ToString
+                                                MyItemDoc.Subject = "SAVEDMIS - " + MyItemDoc.Subject.ToString
                                             End If
 
                                         Else
-                                            CType(MyItemDoc, Outlook.DocumentItem).Subject = "SAVEDMIS"
+                                            MyItemDoc.Subject = "SAVEDMIS"
                                         End If
                                     Else
-                                        CType(MyItemDoc, Outlook.DocumentItem).Subject = "SAVEDMIS"
+                                        MyItemDoc.Subject = "SAVEDMIS"
                                     End If
-                                    CType(MyItemDoc, Outlook.DocumentItem).Save()
+                                    MyItemDoc.Save()
                                 Catch ex As Exception
 
                                 End Try
@@ -486,11 +486,11 @@ Partial Class frmJalreraMail
                             DocData.itemType = 1
                             SubjectStr = "" : ToTextBox = ""
 
-                            If Not CType(oMI, Outlook.MailItem).Subject Is Nothing Then
-                                If Not IsDBNull(CType(oMI, Outlook.MailItem).Subject) Then
+                            If Not oMI.Subject Is Nothing Then
+                                If Not IsDBNull(oMI.Subject) Then
 
-                                    If CType(oMI, Outlook.MailItem).Subject.ToString <> "" Then
-                                        SubjectStr = CType(oMI, Outlook.MailItem).Subject.ToString
+                                    If oMI.Subject.ToString <> "" Then
+                                        SubjectStr = oMI.Subject.ToString
                                     Else
                                         SubjectStr = "אי-מייל"
                                     End If
@@ -504,10 +504,10 @@ Partial Class frmJalreraMail
                             ' The sender name is used when present, and otherwise the account
                             ' text. The date below is the received time rather than the creation
                             ' time.
-                            If Not CType(oMI, Outlook.MailItem).SenderName Is Nothing Then
-                                If Not IsDBNull(CType(oMI, Outlook.MailItem).SenderName) Then
-                                    If CType(oMI, Outlook.MailItem).SenderName.ToString <> "" Then
-                                        ToTextBox = CType(oMI, Outlook.MailItem).SenderName.ToString
+                            If Not oMI.SenderName Is Nothing Then
+                                If Not IsDBNull(oMI.SenderName) Then
+                                    If oMI.SenderName.ToString <> "" Then
+                                        ToTextBox = oMI.SenderName.ToString
                                     Else
                                         ToTextBox = AccountCbm.Text
                                     End If
@@ -521,36 +521,36 @@ Partial Class frmJalreraMail
 
                             If oai.TatFlag = True Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(CType(oMI, Outlook.MailItem).ReceivedTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(oMI.ReceivedTime.Date, "dd/MM/yyyy").ToString)
                                 Else
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(CType(oMI, Outlook.MailItem).ReceivedTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(oMI.ReceivedTime.Date, "dd/MM/yyyy").ToString)
                                 End If
 
                             Else
-                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(CType(oMI, Outlook.MailItem).ReceivedTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(oMI.ReceivedTime.Date, "dd/MM/yyyy").ToString)
 
                             End If
 
 
                             If oai.isSAVEDMIS Then
                                 Try
-                                    If Not CType(oMI, Outlook.MailItem).Subject Is Nothing Then
-                                        If Not IsDBNull(CType(oMI, Outlook.MailItem).Subject) Then
-                                            If CType(oMI, Outlook.MailItem).Subject.ToString <> "" Then
-                                                Descrtxt.Text = CType(oMI, Outlook.MailItem).Subject.ToString
-                                                CType(oMI, Outlook.MailItem).Subject = "SAVEDMIS - " + CType(oMI, Outlook.MailItem).Subject.ToString
+                                    If Not oMI.Subject Is Nothing Then
+                                        If Not IsDBNull(oMI.Subject) Then
+                                            If oMI.Subject.ToString <> "" Then
+                                                Descrtxt.Text = oMI.Subject.ToString
+                                                oMI.Subject = "SAVEDMIS - " + oMI.Subject.ToString
                                             End If
 
                                         Else
                                             ' For mail, a null subject becomes "SAVEDMIS - ",
                                             ' keeping the separator; the other item classes use
                                             ' "SAVEDMIS".
-                                            CType(oMI, Outlook.MailItem).Subject = "SAVEDMIS - "
+                                            oMI.Subject = "SAVEDMIS - "
                                         End If
                                     Else
-                                        CType(oMI, Outlook.MailItem).Subject = "SAVEDMIS - "
+                                        oMI.Subject = "SAVEDMIS - "
                                     End If
-                                    CType(oMI, Outlook.MailItem).Save()
+                                    oMI.Save()
                                 Catch ex As Exception
                                 End Try
                             End If
@@ -561,10 +561,10 @@ Partial Class frmJalreraMail
                             DocData.itemType = 2
                             SubjectStr = "" : ToTextBox = ""
 
-                            If Not CType(oRI, Outlook.ReportItem).Subject Is Nothing Then
-                                If Not IsDBNull(CType(oRI, Outlook.ReportItem).Subject) Then
-                                    If CType(oRI, Outlook.ReportItem).Subject.ToString <> "" Then
-                                        SubjectStr = CType(oRI, Outlook.ReportItem).Subject.ToString
+                            If Not oRI.Subject Is Nothing Then
+                                If Not IsDBNull(oRI.Subject) Then
+                                    If oRI.Subject.ToString <> "" Then
+                                        SubjectStr = oRI.Subject.ToString
                                     Else
                                         SubjectStr = "אישור מסירה"
                                     End If
@@ -577,34 +577,34 @@ Partial Class frmJalreraMail
                             ToTextBox = AccountCbm.Text
                             If oai.TatFlag = True Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(CType(oRI, Outlook.ReportItem).CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(oRI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                                 Else
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(CType(oRI, Outlook.ReportItem).CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(oRI.CreationTime.Date, "dd/MM/yyyy").ToString)
                                 End If
 
                             Else
-                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(CType(oRI, Outlook.ReportItem).CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(oRI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                             End If
 
 
                             If oai.isSAVEDMIS Then
                                 Try
-                                    If Not CType(oRI, Outlook.ReportItem).Subject Is Nothing Then
-                                        If Not IsDBNull(CType(oRI, Outlook.ReportItem).Subject) Then
-                                            If CType(oRI, Outlook.ReportItem).Subject.ToString <> "" Then
-                                                Descrtxt.Text = CType(oRI, Outlook.ReportItem).Subject.ToString
-                                                CType(oRI, Outlook.ReportItem).Subject = "SAVEDMIS - " + CType(oRI, Outlook.ReportItem).Subject.ToString
+                                    If Not oRI.Subject Is Nothing Then
+                                        If Not IsDBNull(oRI.Subject) Then
+                                            If oRI.Subject.ToString <> "" Then
+                                                Descrtxt.Text = oRI.Subject.ToString
+                                                oRI.Subject = "SAVEDMIS - " + oRI.Subject.ToString
                                             End If
 
                                         Else
-                                            CType(oRI, Outlook.ReportItem).Subject = "SAVEDMIS"
+                                            oRI.Subject = "SAVEDMIS"
                                         End If
                                     Else
-                                        CType(oRI, Outlook.ReportItem).Subject = "SAVEDMIS"
+                                        oRI.Subject = "SAVEDMIS"
                                     End If
-                                    CType(oRI, Outlook.ReportItem).Save()
+                                    oRI.Save()
                                 Catch ex As Exception
                                 End Try
                             End If
@@ -615,10 +615,10 @@ Partial Class frmJalreraMail
                             DocData.itemType = 4
                             SubjectStr = "" : ToTextBox = ""
 
-                            If Not CType(myPI, Outlook.PostItem).Subject Is Nothing Then
-                                If Not IsDBNull(CType(myPI, Outlook.PostItem).Subject) Then
-                                    If CType(myPI, Outlook.PostItem).Subject.ToString <> "" Then
-                                        SubjectStr = CType(myPI, Outlook.PostItem).Subject.ToString
+                            If Not myPI.Subject Is Nothing Then
+                                If Not IsDBNull(myPI.Subject) Then
+                                    If myPI.Subject.ToString <> "" Then
+                                        SubjectStr = myPI.Subject.ToString
                                     Else
                                         SubjectStr = "אי-מייל"
                                     End If
@@ -631,31 +631,31 @@ Partial Class frmJalreraMail
                             ToTextBox = AccountCbm.Text
                             If oai.TatFlag = True Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(CType(myPI, Outlook.PostItem).CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myPI.CreationTime.Date, "dd/MM/yyyy").ToString)
                                 Else
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(CType(myPI, Outlook.PostItem).CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myPI.CreationTime.Date, "dd/MM/yyyy").ToString)
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(CType(myPI, Outlook.PostItem).CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myPI.CreationTime.Date, "dd/MM/yyyy").ToString)
                             End If
 
 
                             If oai.isSAVEDMIS Then
                                 Try
-                                    If Not CType(myPI, Outlook.PostItem).Subject Is Nothing Then
-                                        If Not IsDBNull(CType(myPI, Outlook.PostItem).Subject) Then
-                                            If CType(myPI, Outlook.PostItem).Subject.ToString <> "" Then
-                                                Descrtxt.Text = CType(myPI, Outlook.PostItem).Subject.ToString
-                                                CType(myPI, Outlook.PostItem).Subject = "SAVEDMIS - " + CType(myPI, Outlook.PostItem).Subject.ToString
+                                    If Not myPI.Subject Is Nothing Then
+                                        If Not IsDBNull(myPI.Subject) Then
+                                            If myPI.Subject.ToString <> "" Then
+                                                Descrtxt.Text = myPI.Subject.ToString
+                                                myPI.Subject = "SAVEDMIS - " + myPI.Subject.ToString
                                             End If
 
                                         Else
-                                            CType(myPI, Outlook.PostItem).Subject = "SAVEDMIS"
+                                            myPI.Subject = "SAVEDMIS"
                                         End If
                                     Else
-                                        CType(myPI, Outlook.PostItem).Subject = "SAVEDMIS"
+                                        myPI.Subject = "SAVEDMIS"
                                     End If
-                                    CType(myPI, Outlook.PostItem).Save()
+                                    myPI.Save()
                                 Catch ex As Exception
                                 End Try
                             End If
@@ -666,10 +666,10 @@ Partial Class frmJalreraMail
                             DocData.itemType = 5
                             SubjectStr = "" : ToTextBox = ""
 
-                            If Not CType(myCI, Outlook.ContactItem).Subject Is Nothing Then
-                                If Not IsDBNull(CType(myCI, Outlook.ContactItem).Subject) Then
-                                    If CType(myCI, Outlook.ContactItem).Subject.ToString <> "" Then
-                                        SubjectStr = CType(myCI, Outlook.ContactItem).Subject.ToString
+                            If Not myCI.Subject Is Nothing Then
+                                If Not IsDBNull(myCI.Subject) Then
+                                    If myCI.Subject.ToString <> "" Then
+                                        SubjectStr = myCI.Subject.ToString
                                     Else
                                         SubjectStr = "איש קשר"
                                     End If
@@ -682,32 +682,32 @@ Partial Class frmJalreraMail
                             ToTextBox = AccountCbm.Text
                             If oai.TatFlag = True Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(CType(myCI, Outlook.ContactItem).CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myCI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                                 Else
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(CType(myCI, Outlook.ContactItem).CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myCI.CreationTime.Date, "dd/MM/yyyy").ToString)
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(CType(myCI, Outlook.ContactItem).CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myCI.CreationTime.Date, "dd/MM/yyyy").ToString)
                             End If
 
 
                             If oai.isSAVEDMIS Then
                                 Try
-                                    If Not CType(myCI, Outlook.ContactItem).Subject Is Nothing Then
-                                        If Not IsDBNull(CType(myCI, Outlook.ContactItem).Subject) Then
-                                            If CType(myCI, Outlook.ContactItem).Subject.ToString <> "" Then
-                                                Descrtxt.Text = CType(myCI, Outlook.ContactItem).Subject.ToString
-                                                CType(myCI, Outlook.ContactItem).Subject = "SAVEDMIS - " + CType(myCI, Outlook.ContactItem).Subject.ToString
+                                    If Not myCI.Subject Is Nothing Then
+                                        If Not IsDBNull(myCI.Subject) Then
+                                            If myCI.Subject.ToString <> "" Then
+                                                Descrtxt.Text = myCI.Subject.ToString
+                                                myCI.Subject = "SAVEDMIS - " + myCI.Subject.ToString
                                             End If
 
                                         Else
-                                            CType(myCI, Outlook.ContactItem).Subject = "SAVEDMIS"
+                                            myCI.Subject = "SAVEDMIS"
                                         End If
                                     Else
-                                        CType(myCI, Outlook.ContactItem).Subject = "SAVEDMIS"
+                                        myCI.Subject = "SAVEDMIS"
                                     End If
-                                    CType(myCI, Outlook.ContactItem).Save()
+                                    myCI.Save()
                                 Catch ex As Exception
                                 End Try
                             End If
@@ -718,10 +718,10 @@ Partial Class frmJalreraMail
                             DocData.itemType = 6
                             SubjectStr = "" : ToTextBox = ""
 
-                            If Not CType(myAI, Outlook.AppointmentItem).Subject Is Nothing Then
-                                If Not IsDBNull(CType(myAI, Outlook.AppointmentItem).Subject) Then
-                                    If CType(myAI, Outlook.AppointmentItem).Subject.ToString <> "" Then
-                                        SubjectStr = CType(myAI, Outlook.AppointmentItem).Subject.ToString
+                            If Not myAI.Subject Is Nothing Then
+                                If Not IsDBNull(myAI.Subject) Then
+                                    If myAI.Subject.ToString <> "" Then
+                                        SubjectStr = myAI.Subject.ToString
                                     Else
                                         SubjectStr = "אאוטלוק"
                                     End If
@@ -734,33 +734,33 @@ Partial Class frmJalreraMail
                             ToTextBox = AccountCbm.Text
                             If oai.TatFlag = True Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(CType(myAI, Outlook.AppointmentItem).CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myAI.CreationTime.Date, "dd/MM/yyyy").ToString)
                                 Else
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(CType(myAI, Outlook.AppointmentItem).CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myAI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(CType(myAI, Outlook.AppointmentItem).CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myAI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                             End If
 
 
                             If oai.isSAVEDMIS Then
                                 Try
-                                    If Not CType(myAI, Outlook.AppointmentItem).Subject Is Nothing Then
-                                        If Not IsDBNull(CType(myAI, Outlook.AppointmentItem).Subject) Then
-                                            If CType(myAI, Outlook.AppointmentItem).Subject.ToString <> "" Then
-                                                Descrtxt.Text = CType(myAI, Outlook.AppointmentItem).Subject.ToString
-                                                CType(myAI, Outlook.AppointmentItem).Subject = "SAVEDMIS - " + CType(myAI, Outlook.AppointmentItem).Subject.ToString
+                                    If Not myAI.Subject Is Nothing Then
+                                        If Not IsDBNull(myAI.Subject) Then
+                                            If myAI.Subject.ToString <> "" Then
+                                                Descrtxt.Text = myAI.Subject.ToString
+                                                myAI.Subject = "SAVEDMIS - " + myAI.Subject.ToString
                                             End If
 
                                         Else
-                                            CType(myAI, Outlook.AppointmentItem).Subject = "SAVEDMIS"
+                                            myAI.Subject = "SAVEDMIS"
                                         End If
                                     Else
-                                        CType(myAI, Outlook.AppointmentItem).Subject = "SAVEDMIS"
+                                        myAI.Subject = "SAVEDMIS"
                                     End If
-                                    CType(myAI, Outlook.AppointmentItem).Save()
+                                    myAI.Save()
                                 Catch ex As Exception
                                 End Try
                             End If
@@ -771,10 +771,10 @@ Partial Class frmJalreraMail
                             DocData.itemType = 7
                             SubjectStr = "" : ToTextBox = ""
 
-                            If Not CType(myTI, Outlook.TaskItem).Subject Is Nothing Then
-                                If Not IsDBNull(CType(myTI, Outlook.TaskItem).Subject) Then
-                                    If CType(myTI, Outlook.TaskItem).Subject.ToString <> "" Then
-                                        SubjectStr = CType(myTI, Outlook.TaskItem).Subject.ToString
+                            If Not myTI.Subject Is Nothing Then
+                                If Not IsDBNull(myTI.Subject) Then
+                                    If myTI.Subject.ToString <> "" Then
+                                        SubjectStr = myTI.Subject.ToString
                                     Else
                                         SubjectStr = "מעקב"
                                     End If
@@ -787,30 +787,30 @@ Partial Class frmJalreraMail
                             ToTextBox = AccountCbm.Text
                             If oai.TatFlag = True Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(CType(myTI, Outlook.TaskItem).CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myTI.CreationTime.Date, "dd/MM/yyyy").ToString)
                                 Else
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(CType(myTI, Outlook.TaskItem).CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myTI.CreationTime.Date, "dd/MM/yyyy").ToString)
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(CType(myTI, Outlook.TaskItem).CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myTI.CreationTime.Date, "dd/MM/yyyy").ToString)
                             End If
 
                             If oai.isSAVEDMIS Then
                                 Try
-                                    If Not CType(myTI, Outlook.TaskItem).Subject Is Nothing Then
-                                        If Not IsDBNull(CType(myTI, Outlook.TaskItem).Subject) Then
-                                            If CType(myTI, Outlook.TaskItem).Subject.ToString <> "" Then
-                                                Descrtxt.Text = CType(myTI, Outlook.TaskItem).Subject.ToString
-                                                CType(myTI, Outlook.TaskItem).Subject = "SAVEDMIS - " + CType(myTI, Outlook.TaskItem).Subject.ToString
+                                    If Not myTI.Subject Is Nothing Then
+                                        If Not IsDBNull(myTI.Subject) Then
+                                            If myTI.Subject.ToString <> "" Then
+                                                Descrtxt.Text = myTI.Subject.ToString
+                                                myTI.Subject = "SAVEDMIS - " + myTI.Subject.ToString
                                             End If
 
                                         Else
-                                            CType(myTI, Outlook.TaskItem).Subject = "SAVEDMIS"
+                                            myTI.Subject = "SAVEDMIS"
                                         End If
                                     Else
-                                        CType(myTI, Outlook.TaskItem).Subject = "SAVEDMIS"
+                                        myTI.Subject = "SAVEDMIS"
                                     End If
-                                    CType(myTI, Outlook.TaskItem).Save()
+                                    myTI.Save()
                                 Catch ex As Exception
 
                                 End Try
@@ -821,10 +821,10 @@ Partial Class frmJalreraMail
                             DocData.JournalItemDD = myJI
                             DocData.itemType = 8
                             SubjectStr = "" : ToTextBox = ""
-                            If Not CType(myJI, Outlook.JournalItem).Subject Is Nothing Then
-                                If Not IsDBNull(CType(myJI, Outlook.JournalItem).Subject) Then
-                                    If CType(myJI, Outlook.JournalItem).Subject.ToString <> "" Then
-                                        SubjectStr = CType(myJI, Outlook.JournalItem).Subject.ToString
+                            If Not myJI.Subject Is Nothing Then
+                                If Not IsDBNull(myJI.Subject) Then
+                                    If myJI.Subject.ToString <> "" Then
+                                        SubjectStr = myJI.Subject.ToString
                                     Else
                                         SubjectStr = "יומן"
                                     End If
@@ -837,32 +837,32 @@ Partial Class frmJalreraMail
                             ToTextBox = AccountCbm.Text
                             If oai.TatFlag = True Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(CType(myJI, Outlook.JournalItem).CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myJI.CreationTime.Date, "dd/MM/yyyy").ToString)
                                 Else
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(CType(myJI, Outlook.JournalItem).CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myJI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(CType(myJI, Outlook.JournalItem).CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myJI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                             End If
 
                             If oai.isSAVEDMIS Then
                                 Try
-                                    If Not CType(myJI, Outlook.JournalItem).Subject Is Nothing Then
-                                        If Not IsDBNull(CType(myJI, Outlook.JournalItem).Subject) Then
-                                            If CType(myJI, Outlook.JournalItem).Subject.ToString <> "" Then
-                                                Descrtxt.Text = CType(myJI, Outlook.JournalItem).Subject.ToString
-                                                CType(myJI, Outlook.JournalItem).Subject = "SAVEDMIS - " + CType(myJI, Outlook.JournalItem).Subject.ToString
+                                    If Not myJI.Subject Is Nothing Then
+                                        If Not IsDBNull(myJI.Subject) Then
+                                            If myJI.Subject.ToString <> "" Then
+                                                Descrtxt.Text = myJI.Subject.ToString
+                                                myJI.Subject = "SAVEDMIS - " + myJI.Subject.ToString
                                             End If
 
                                         Else
-                                            CType(myJI, Outlook.JournalItem).Subject = "SAVEDMIS"
+                                            myJI.Subject = "SAVEDMIS"
                                         End If
                                     Else
-                                        CType(myJI, Outlook.JournalItem).Subject = "SAVEDMIS"
+                                        myJI.Subject = "SAVEDMIS"
                                     End If
-                                    CType(myJI, Outlook.JournalItem).Save()
+                                    myJI.Save()
                                 Catch ex As Exception
                                 End Try
                             End If
@@ -873,10 +873,10 @@ Partial Class frmJalreraMail
                             DocData.itemType = 9
                             SubjectStr = "" : ToTextBox = ""
 
-                            If Not CType(myDLI, Outlook.DistListItem).Subject Is Nothing Then
-                                If Not IsDBNull(CType(myDLI, Outlook.DistListItem).Subject) Then
-                                    If CType(myDLI, Outlook.DistListItem).Subject.ToString <> "" Then
-                                        SubjectStr = CType(myDLI, Outlook.DistListItem).Subject.ToString
+                            If Not myDLI.Subject Is Nothing Then
+                                If Not IsDBNull(myDLI.Subject) Then
+                                    If myDLI.Subject.ToString <> "" Then
+                                        SubjectStr = myDLI.Subject.ToString
                                     Else
                                         SubjectStr = "אאוטלוק"
                                     End If
@@ -889,34 +889,34 @@ Partial Class frmJalreraMail
                             ToTextBox = AccountCbm.Text
                             If oai.TatFlag = True Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(CType(myDLI, Outlook.DistListItem).CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myDLI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                                 Else
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(CType(myDLI, Outlook.DistListItem).CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myDLI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(CType(myDLI, Outlook.DistListItem).CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myDLI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                             End If
 
 
                             If oai.isSAVEDMIS Then
                                 Try
-                                    If Not CType(myDLI, Outlook.DistListItem).Subject Is Nothing Then
-                                        If Not IsDBNull(CType(myDLI, Outlook.DistListItem).Subject) Then
-                                            If CType(myDLI, Outlook.DistListItem).Subject.ToString <> "" Then
-                                                Descrtxt.Text = CType(myDLI, Outlook.DistListItem).Subject.ToString
-                                                CType(myDLI, Outlook.DistListItem).Subject = "SAVEDMIS - " + CType(myDLI, Outlook.DistListItem).Subject.ToString
+                                    If Not myDLI.Subject Is Nothing Then
+                                        If Not IsDBNull(myDLI.Subject) Then
+                                            If myDLI.Subject.ToString <> "" Then
+                                                Descrtxt.Text = myDLI.Subject.ToString
+                                                myDLI.Subject = "SAVEDMIS - " + myDLI.Subject.ToString
                                             End If
 
                                         Else
-                                            CType(myDLI, Outlook.DistListItem).Subject = "SAVEDMIS"
+                                            myDLI.Subject = "SAVEDMIS"
                                         End If
                                     Else
-                                        CType(myDLI, Outlook.DistListItem).Subject = "SAVEDMIS"
+                                        myDLI.Subject = "SAVEDMIS"
                                     End If
-                                    CType(myDLI, Outlook.DistListItem).Save()
+                                    myDLI.Save()
                                 Catch ex As Exception
                                 End Try
                             End If
@@ -931,10 +931,10 @@ Partial Class frmJalreraMail
                             DocData.itemType = 10
                             SubjectStr = "" : ToTextBox = ""
 
-                            If Not CType(myNI, Outlook.NoteItem).Subject Is Nothing Then
-                                If Not IsDBNull(CType(myNI, Outlook.NoteItem).Subject) Then
-                                    If CType(myNI, Outlook.NoteItem).Subject.ToString <> "" Then
-                                        SubjectStr = CType(myNI, Outlook.NoteItem).Subject.ToString
+                            If Not myNI.Subject Is Nothing Then
+                                If Not IsDBNull(myNI.Subject) Then
+                                    If myNI.Subject.ToString <> "" Then
+                                        SubjectStr = myNI.Subject.ToString
                                     Else
                                         SubjectStr = "פתק"
                                     End If
@@ -947,14 +947,14 @@ Partial Class frmJalreraMail
                             ToTextBox = AccountCbm.Text
                             If oai.TatFlag = True Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(CType(myNI, Outlook.NoteItem).CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myNI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                                 Else
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(CType(myNI, Outlook.NoteItem).CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myNI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(CType(myNI, Outlook.NoteItem).CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myNI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                             End If
 
@@ -964,10 +964,10 @@ Partial Class frmJalreraMail
                             DocData.itemType = 11
                             SubjectStr = "" : ToTextBox = ""
 
-                            If Not CType(myMI, Outlook.MeetingItem).Subject Is Nothing Then
-                                If Not IsDBNull(CType(myMI, Outlook.MeetingItem).Subject) Then
-                                    If CType(myMI, Outlook.MeetingItem).Subject.ToString <> "" Then
-                                        SubjectStr = CType(myMI, Outlook.MeetingItem).Subject.ToString
+                            If Not myMI.Subject Is Nothing Then
+                                If Not IsDBNull(myMI.Subject) Then
+                                    If myMI.Subject.ToString <> "" Then
+                                        SubjectStr = myMI.Subject.ToString
                                     Else
                                         SubjectStr = "זימון פגישה"
                                     End If
@@ -980,33 +980,33 @@ Partial Class frmJalreraMail
                             ToTextBox = AccountCbm.Text
                             If oai.TatFlag = True Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(CType(myMI, Outlook.MeetingItem).CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myMI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                                 Else
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(CType(myMI, Outlook.MeetingItem).CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myMI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(CType(myMI, Outlook.MeetingItem).CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myMI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                             End If
 
                             If oai.isSAVEDMIS Then
                                 Try
-                                    If Not CType(myMI, Outlook.MeetingItem).Subject Is Nothing Then
-                                        If Not IsDBNull(CType(myMI, Outlook.MeetingItem).Subject) Then
-                                            If CType(myMI, Outlook.MeetingItem).Subject.ToString <> "" Then
-                                                Descrtxt.Text = CType(myMI, Outlook.MeetingItem).Subject.ToString
-                                                CType(myMI, Outlook.MeetingItem).Subject = "SAVEDMIS - " + CType(myMI, Outlook.MeetingItem).Subject.ToString
+                                    If Not myMI.Subject Is Nothing Then
+                                        If Not IsDBNull(myMI.Subject) Then
+                                            If myMI.Subject.ToString <> "" Then
+                                                Descrtxt.Text = myMI.Subject.ToString
+                                                myMI.Subject = "SAVEDMIS - " + myMI.Subject.ToString
                                             End If
 
                                         Else
-                                            CType(myMI, Outlook.MeetingItem).Subject = "SAVEDMIS"
+                                            myMI.Subject = "SAVEDMIS"
                                         End If
                                     Else
-                                        CType(myMI, Outlook.MeetingItem).Subject = "SAVEDMIS"
+                                        myMI.Subject = "SAVEDMIS"
                                     End If
-                                    CType(myMI, Outlook.MeetingItem).Save()
+                                    myMI.Save()
                                 Catch ex As Exception
                                 End Try
                             End If
@@ -1021,14 +1021,14 @@ Partial Class frmJalreraMail
                 ' An exception stops all remaining selected items, and the form stays open. Items
                 ' already filed or marked stay so.
                 MsgBox(Err.Description)
-                Me.Cursor = cur1
+                Me.Cursor = savedCursor
                 Exit Sub
             End Try
 
         End If   ''end of use selected item
 
         ' The cursor is restored and the success message is shown whenever execution gets here.
-        Me.Cursor = cur1
+        Me.Cursor = savedCursor
         Try
             MsgBox("פעולה הסתיימה בהצלחה", 0, "משפטית")
             ' The form closes only after the user dismisses the message box.

@@ -10,14 +10,13 @@ Partial Public Class frmJalreraMail
     Private Sub Button4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button4.Click
         ' Set before any DocData call below.
         DocData.oai = Me.oai
-        Dim curcusor As Cursor
-        curcusor = Cursor
+        Dim savedCursor As Cursor
+        savedCursor = Cursor
         Cursor = Cursors.WaitCursor
 
         Dim cnt As Integer
-        Dim cnt1, cnt2 As Integer
-        Dim strSQL, strsql2, c, c1, c2, c3, c4(), c5, c6 As String
-        Dim c7, c8 As String
+        Dim cnt2 As Integer
+        Dim strSQL, strsql2, DocTypeDoc, SubjectDoc, TatSbjDoc, DescriptionDoc, TypeDoc, ToTextBox As String
         Dim myItem3 As Outlook.MailItem
         Dim st, msg As String
         Try
@@ -60,7 +59,7 @@ Partial Public Class frmJalreraMail
                 If Not SetCheckMustFields(2) Then
                     ' The wait cursor is put back before every early exit; otherwise it would stay
                     ' on after a failed check.
-                    Me.Cursor = curcusor
+                    Me.Cursor = savedCursor
                     Exit Sub
                 End If
 
@@ -167,7 +166,7 @@ Partial Public Class frmJalreraMail
                 End Try
 
                 If Not CheckMustFieldsGrid() Then
-                    Me.Cursor = curcusor
+                    Me.Cursor = savedCursor
                     Exit Sub
                 End If
 
@@ -179,23 +178,23 @@ Partial Public Class frmJalreraMail
                     ' 0-based and the Outlook collection is 1-based. The grid must therefore hold
                     ' one row per attachment, in collection order. With no attachments the range
                     ' is 0 To -1 and nothing runs.
-                    For cnt = 0 To CType(oMI.Attachments.Count - 1, Integer)
-                        c = ""
-                        c1 = ""
-                        c2 = ""
-                        c3 = ""
-                        c6 = ""
+                    For cnt = 0 To oMI.Attachments.Count - 1
+                        DocTypeDoc = ""
+                        SubjectDoc = ""
+                        TatSbjDoc = ""
+                        DescriptionDoc = ""
+                        ToTextBox = ""
                         ' Column 0 is the tick box. Unticked attachments are neither filed nor
                         ' announced.
                         If AttchDataGrid.Rows(cnt).Cells(0).Value = True Then
                             ' Scans the attachment name backwards to the last dot and takes what
                             ' follows as the extension. "report.final.pdf" has its last dot at
                             ' index 12, so Substring(13, 16 - 1 - 12) gives "pdf". A name with no
-                            ' dot leaves c5 empty.
+                            ' dot leaves TypeDoc empty.
                             For cnt2 = oMI.Attachments.Item(cnt + 1).FileName.Length - 1 To 0 Step -1
-                                c5 = ""
+                                TypeDoc = ""
                                 If oMI.Attachments.Item(cnt + 1).FileName.Substring(cnt2, 1) = "." Then
-                                    c5 = oMI.Attachments.Item(cnt + 1).FileName.Substring(cnt2 + 1, oMI.Attachments.Item(cnt + 1).FileName.Length - 1 - cnt2)
+                                    TypeDoc = oMI.Attachments.Item(cnt + 1).FileName.Substring(cnt2 + 1, oMI.Attachments.Item(cnt + 1).FileName.Length - 1 - cnt2)
                                     Exit For
                                 End If
                             Next
@@ -204,45 +203,45 @@ Partial Public Class frmJalreraMail
                             ' holding "" also falls back to the form-wide doc type. The same holds
                             ' for every cell tested this way below.
                             If AttchDataGrid.Rows(cnt).Cells(2).Value <> Nothing Then
-                                c = AttchDataGrid.Rows(cnt).Cells(2).Value.ToString()
+                                DocTypeDoc = AttchDataGrid.Rows(cnt).Cells(2).Value.ToString()
                             Else
-                                c = Me.DocTypecmb.Text
+                                DocTypeDoc = Me.DocTypecmb.Text
                             End If
                             ' FaxProperties is refilled for each row, so setFX receives that
                             ' attachment's doc type, description and sender together with the
                             ' form's customer, file and account text.
-                            FaxProperties.setdoctype(c.ToString)
+                            FaxProperties.setdoctype(DocTypeDoc.ToString)
                             If AttchDataGrid.Rows(cnt).Cells(3).Value <> Nothing Then
                                 ' This column is read through FormattedValue, the text shown in
                                 ' the cell, while the other columns use the raw Value.
-                                c1 = AttchDataGrid.Rows(cnt).Cells(3).FormattedValue.ToString()
+                                SubjectDoc = AttchDataGrid.Rows(cnt).Cells(3).FormattedValue.ToString()
                             Else
-                                c1 = Me.Subjectcmb.Text
+                                SubjectDoc = Me.Subjectcmb.Text
                             End If
 
 
                             If AttchDataGrid.Rows(cnt).Cells(4).Value <> Nothing Then
-                                c2 = AttchDataGrid.Rows(cnt).Cells(4).Value.ToString()
+                                TatSbjDoc = AttchDataGrid.Rows(cnt).Cells(4).Value.ToString()
                             Else
-                                c2 = Me.TatSbjcmb.Text
+                                TatSbjDoc = Me.TatSbjcmb.Text
                             End If
                             ' Description priority: the row's own text first, then column 1 when
                             ' cbFileName is ticked, then the form's description.
                             If AttchDataGrid.Rows(cnt).Cells(6).Value <> Nothing Then
-                                c3 = AttchDataGrid.Rows(cnt).Cells(6).Value.ToString()
+                                DescriptionDoc = AttchDataGrid.Rows(cnt).Cells(6).Value.ToString()
                             ElseIf cbFileName.Checked Then
-                                c3 = AttchDataGrid.Rows(cnt).Cells(1).Value.ToString()
+                                DescriptionDoc = AttchDataGrid.Rows(cnt).Cells(1).Value.ToString()
 
                             Else
-                                c3 = Me.Descrtxt.Text
+                                DescriptionDoc = Me.Descrtxt.Text
                             End If
-                            FaxProperties.setdescription(c3.ToString)
+                            FaxProperties.setdescription(DescriptionDoc.ToString)
                             If AttchDataGrid.Rows(cnt).Cells(5).Value <> Nothing Then
-                                c6 = AttchDataGrid.Rows(cnt).Cells(5).Value.ToString()
+                                ToTextBox = AttchDataGrid.Rows(cnt).Cells(5).Value.ToString()
                             Else
-                                c6 = Me.txttobox.Text
+                                ToTextBox = Me.txttobox.Text
                             End If
-                            FaxProperties.setsender(c6.ToString)
+                            FaxProperties.setsender(ToTextBox.ToString)
                             FaxProperties.setcustname(Me.Custcmb.Text)
                             FaxProperties.setfilename(Me.Filecmb.Text)
                             FaxProperties.setkaldan(Me.AccountCbm.Text)
@@ -253,22 +252,22 @@ Partial Public Class frmJalreraMail
                                 If tatcmb.SelectedIndex = -1 Then
                                     ' The tenth argument is cnt + 1, the attachment's 1-based
                                     ' Outlook index. Whole-item filings pass 0 in that position.
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, c5, c, c1, c2, c3, c6, Me.AccountCbm.Text, cnt + 1, Me.Date_18msk.Text)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, TypeDoc, DocTypeDoc, SubjectDoc, TatSbjDoc, DescriptionDoc, ToTextBox, Me.AccountCbm.Text, cnt + 1, Me.Date_18msk.Text)
 
                                 Else
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, c5, c, c1, c2, c3, c6, Me.AccountCbm.Text, cnt + 1, Me.Date_18msk.Text)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, TypeDoc, DocTypeDoc, SubjectDoc, TatSbjDoc, DescriptionDoc, ToTextBox, Me.AccountCbm.Text, cnt + 1, Me.Date_18msk.Text)
 
 
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, c5, c, c1, c2, c3, c6, Me.AccountCbm.Text, cnt + 1, Me.Date_18msk.Text)
+                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, TypeDoc, DocTypeDoc, SubjectDoc, TatSbjDoc, DescriptionDoc, ToTextBox, Me.AccountCbm.Text, cnt + 1, Me.Date_18msk.Text)
                             End If
                             ' One notice is sent per filed attachment, carrying that attachment's
-                            ' own description c3.
+                            ' own description DescriptionDoc.
                             If oai.IsSendMsg And cbMsgWorker.SelectedIndex <> -1 Then
                                 msg = " התקבל מייל מ " & Me.txttobox.Text
                                 msg = msg & " סימוכין " & FaxProperties.getsimuchin()
-                                msg = msg & " תאור " & c3
+                                msg = msg & " תאור " & DescriptionDoc
                                 f_idkunmsg(1, msg, Me.Filecmb.SelectedValue.ToString, Me.Custcmb.SelectedValue.ToString, Me.cbMsgWorker.SelectedValue.ToString, Now, "", "")
                             End If
                         End If
@@ -276,7 +275,7 @@ Partial Public Class frmJalreraMail
 
                 Catch ex As Exception
                     MsgBox(ex.Message)
-                    Me.Cursor = curcusor
+                    Me.Cursor = savedCursor
                     Exit Sub
                 End Try
 
@@ -348,13 +347,13 @@ Partial Public Class frmJalreraMail
                 DocData.setFX(FaxProperties)
 
                 If Not SetCheckMustFields(2) Then
-                    Me.Cursor = curcusor
+                    Me.Cursor = savedCursor
                     Exit Sub
 
                 End If
 
                 If Not CheckMustFieldsGrid() Then
-                    Me.Cursor = curcusor
+                    Me.Cursor = savedCursor
                     Exit Sub
 
                 End If
@@ -450,63 +449,63 @@ Partial Public Class frmJalreraMail
                 ' Unlike the attachments-only loop, this one neither updates FaxProperties per
                 ' attachment nor sends a notice per attachment.
                 Try
-                For cnt = 0 To CType(oMI.Attachments.Count - 1, Integer)
-                    c = ""
-                    c1 = ""
-                    c2 = ""
-                    c3 = ""
-                    c6 = ""
+                For cnt = 0 To oMI.Attachments.Count - 1
+                    DocTypeDoc = ""
+                    SubjectDoc = ""
+                    TatSbjDoc = ""
+                    DescriptionDoc = ""
+                    ToTextBox = ""
                     If AttchDataGrid.Rows(cnt).Cells(0).Value = True Then
                         For cnt2 = oMI.Attachments.Item(cnt + 1).FileName.Length - 1 To 0 Step -1
-                            c5 = ""
+                            TypeDoc = ""
                             If oMI.Attachments.Item(cnt + 1).FileName.Substring(cnt2, 1) = "." Then
-                                c5 = oMI.Attachments.Item(cnt + 1).FileName.Substring(cnt2 + 1, oMI.Attachments.Item(cnt + 1).FileName.Length - 1 - cnt2)
+                                TypeDoc = oMI.Attachments.Item(cnt + 1).FileName.Substring(cnt2 + 1, oMI.Attachments.Item(cnt + 1).FileName.Length - 1 - cnt2)
                                 Exit For
                             End If
                         Next
 
                         If AttchDataGrid.Rows(cnt).Cells(2).Value <> Nothing Then
-                            c = AttchDataGrid.Rows(cnt).Cells(2).Value.ToString()
+                            DocTypeDoc = AttchDataGrid.Rows(cnt).Cells(2).Value.ToString()
                         Else
-                            c = Me.DocTypecmb.Text
+                            DocTypeDoc = Me.DocTypecmb.Text
                         End If
                         If AttchDataGrid.Rows(cnt).Cells(3).Value <> Nothing Then
-                            c1 = AttchDataGrid.Rows(cnt).Cells(3).FormattedValue.ToString()
+                            SubjectDoc = AttchDataGrid.Rows(cnt).Cells(3).FormattedValue.ToString()
                         Else
-                            c1 = Me.Subjectcmb.Text
+                            SubjectDoc = Me.Subjectcmb.Text
                         End If
                         If AttchDataGrid.Rows(cnt).Cells(4).Value <> Nothing Then
-                            c2 = AttchDataGrid.Rows(cnt).Cells(4).Value.ToString()
+                            TatSbjDoc = AttchDataGrid.Rows(cnt).Cells(4).Value.ToString()
                         Else
-                            c2 = Me.TatSbjcmb.Text
+                            TatSbjDoc = Me.TatSbjcmb.Text
                         End If
                         If AttchDataGrid.Rows(cnt).Cells(6).Value <> Nothing Then
-                            c3 = AttchDataGrid.Rows(cnt).Cells(6).Value.ToString()
+                            DescriptionDoc = AttchDataGrid.Rows(cnt).Cells(6).Value.ToString()
                         ElseIf cbFileName.Checked Then
-                            c3 = AttchDataGrid.Rows(cnt).Cells(1).Value.ToString()
+                            DescriptionDoc = AttchDataGrid.Rows(cnt).Cells(1).Value.ToString()
 
                         Else
-                            c3 = Me.Descrtxt.Text
+                            DescriptionDoc = Me.Descrtxt.Text
                         End If
                         If AttchDataGrid.Rows(cnt).Cells(5).Value <> Nothing Then
-                            c6 = AttchDataGrid.Rows(cnt).Cells(5).Value.ToString()
+                            ToTextBox = AttchDataGrid.Rows(cnt).Cells(5).Value.ToString()
                         Else
-                            c6 = Me.txttobox.Text
+                            ToTextBox = Me.txttobox.Text
                         End If
                         If oai.TatFlag Then
                             If tatcmb.SelectedIndex = -1 Then
-                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, c5, c, c1, c2, c3, c6, Me.AccountCbm.Text, cnt + 1, Me.Date_18msk.Text)
+                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, TypeDoc, DocTypeDoc, SubjectDoc, TatSbjDoc, DescriptionDoc, ToTextBox, Me.AccountCbm.Text, cnt + 1, Me.Date_18msk.Text)
                             Else
-                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, c5, c, c1, c2, c3, c6, Me.AccountCbm.Text, cnt + 1, Me.Date_18msk.Text)
+                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, TypeDoc, DocTypeDoc, SubjectDoc, TatSbjDoc, DescriptionDoc, ToTextBox, Me.AccountCbm.Text, cnt + 1, Me.Date_18msk.Text)
                             End If
                         Else
-                            DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, c5, c, c1, c2, c3, c6, Me.AccountCbm.Text, cnt + 1, Me.Date_18msk.Text)
+                            DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, TypeDoc, DocTypeDoc, SubjectDoc, TatSbjDoc, DescriptionDoc, ToTextBox, Me.AccountCbm.Text, cnt + 1, Me.Date_18msk.Text)
                         End If
                     End If
                 Next
                 Catch ex As Exception
                     MsgBox(ex.Message)
-                    Me.Cursor = curcusor
+                    Me.Cursor = savedCursor
                     Exit Sub
                 End Try
 
@@ -546,20 +545,20 @@ Partial Public Class frmJalreraMail
             ' Every selected item is filed with the form-wide fields, so validation here is called
             ' with 5 rather than the 2 used on the single-mail path.
             If Not SetCheckMustFields(5) Then
-                Me.Cursor = curcusor
+                Me.Cursor = savedCursor
                 Exit Sub
             End If
 
 
             Try
                 oai.oApp = oai.OutlookApp
-                Dim Myeapsel As Outlook.Selection
+                Dim olSelection As Outlook.Selection
                 Dim numMark As Integer
                 Dim numMarkCou As Integer
-                Dim i2, i3 As String
+                Dim SubjectStr As String
 
-                Myeapsel = oai.oApp.ActiveExplorer.Selection
-                numMark = Myeapsel.Count
+                olSelection = oai.oApp.ActiveExplorer.Selection
+                numMark = olSelection.Count
 
                 ' Selection is 1-based, so items run from 1 to Count. An empty selection files
                 ' nothing.
@@ -567,10 +566,10 @@ Partial Public Class frmJalreraMail
 
                     ' Document items are matched by TypeName before the OutlookItem wrapper is
                     ' built. They are handled apart from the ObjectClass chain below.
-                    If TypeName(Myeapsel.Item(numMarkCou)).ToString = "DocumentItem" Then
+                    If TypeName(olSelection.Item(numMarkCou)).ToString = "DocumentItem" Then
 
 
-                        Me.MyItemDoc = Myeapsel.Item(numMarkCou)
+                        Me.MyItemDoc = olSelection.Item(numMarkCou)
                         ' A document item without an attachment is skipped with a message, and the
                         ' loop moves on to the next selected item.
                         If Me.MyItemDoc.Attachments.Count = 0 Then
@@ -584,33 +583,33 @@ Partial Public Class frmJalreraMail
                         ' 9 distribution list, 10 note, 11 meeting request, 12 document). Keep
                         ' each pair in step.
                         DocData.itemType = 12
-                        i2 = ""
-                        i3 = ""
+                        SubjectStr = ""
+                        ToTextBox = ""
 
                         If Not Me.MyItemDoc.Subject Is Nothing Then
                             If Not IsDBNull(Me.MyItemDoc.Subject) Then
                                 If Me.MyItemDoc.Subject.ToString <> "" Then
-                                    i2 = Me.MyItemDoc.Subject.ToString
+                                    SubjectStr = Me.MyItemDoc.Subject.ToString
                                 Else
-                                    i2 = "קובץ"
+                                    SubjectStr = "קובץ"
                                 End If
                             Else
-                                i2 = "קובץ"
+                                SubjectStr = "קובץ"
                             End If
                         Else
-                            i2 = "קובץ"
+                            SubjectStr = "קובץ"
 
                         End If
 
-                        i3 = Me.AccountCbm.Text
+                        ToTextBox = Me.AccountCbm.Text
                         ' The extension comes from the subject's last dot, as with attachment
                         ' names: "memo.docx" gives "docx".
                         For cnt2 = Me.MyItemDoc.Subject.ToString.Length - 1 To 0 Step -1
-                            c5 = ""
+                            TypeDoc = ""
 
 
                             If Me.MyItemDoc.Subject.ToString.Substring(cnt2, 1) = "." Then
-                                c5 = Me.MyItemDoc.Subject.ToString.Substring(cnt2 + 1, Me.MyItemDoc.Subject.ToString.Length - 1 - cnt2)
+                                TypeDoc = Me.MyItemDoc.Subject.ToString.Substring(cnt2 + 1, Me.MyItemDoc.Subject.ToString.Length - 1 - cnt2)
                                 Exit For
                             End If
                         Next
@@ -619,14 +618,14 @@ Partial Public Class frmJalreraMail
                                 ' Multi-item filings date each item from its own CreationTime
                                 ' (ReceivedTime for mail), day first and four-digit year. The date
                                 ' box used for a single mail is ignored here.
-                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, c5, Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, i2, i3, Me.AccountCbm.Text, 0, Format(Me.MyItemDoc.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, TypeDoc, Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.MyItemDoc.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                             Else
-                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, c5, Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, i2, i3, Me.AccountCbm.Text, 0, Format(Me.MyItemDoc.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, TypeDoc, Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.MyItemDoc.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                             End If
                         Else
-                            DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, c5, Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, i2, i3, Me.AccountCbm.Text, 0, Format(Me.MyItemDoc.CreationTime.Date, "dd/MM/yyyy").ToString)
+                            DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, TypeDoc, Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.MyItemDoc.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                         End If
 
@@ -658,26 +657,26 @@ Partial Public Class frmJalreraMail
                     Else
                         ' The wrapper is used only to read ObjectClass. A class not listed below
                         ' falls through and is not filed.
-                        Me.MyItem = New OutlookItem(Myeapsel.Item(numMarkCou))
+                        Me.MyItem = New OutlookItem(olSelection.Item(numMarkCou))
                         If MyItem.ObjectClass = OlObjectClass.olMail Then
-                            Me.oMI = Myeapsel.Item(numMarkCou)
+                            Me.oMI = olSelection.Item(numMarkCou)
                             DocData.mailItemDD = Me.oMI
 
                             DocData.itemType = 1
-                            i2 = ""
-                            i3 = ""
+                            SubjectStr = ""
+                            ToTextBox = ""
                             If Not Me.oMI.Subject Is Nothing Then
                                 If Not IsDBNull(Me.oMI.Subject) Then
                                     If Me.oMI.Subject.ToString <> "" Then
-                                        i2 = Me.oMI.Subject.ToString
+                                        SubjectStr = Me.oMI.Subject.ToString
                                     Else
-                                        i2 = "אי-מייל"
+                                        SubjectStr = "אי-מייל"
                                     End If
                                 Else
-                                    i2 = "אי-מייל"
+                                    SubjectStr = "אי-מייל"
                                 End If
                             Else
-                                i2 = "אי-מייל"
+                                SubjectStr = "אי-מייל"
 
                             End If
                             ' The sender passed for a mail is its SenderName, falling back to
@@ -686,29 +685,29 @@ Partial Public Class frmJalreraMail
                             If Not Me.oMI.SenderName Is Nothing Then
                                 If Not IsDBNull(Me.oMI.SenderName) Then
                                     If Me.oMI.SenderName.ToString <> "" Then
-                                        i3 = Me.oMI.SenderName.ToString
+                                        ToTextBox = Me.oMI.SenderName.ToString
                                     Else
-                                        i3 = Me.AccountCbm.Text
+                                        ToTextBox = Me.AccountCbm.Text
                                     End If
                                 Else
-                                    i3 = Me.AccountCbm.Text
+                                    ToTextBox = Me.AccountCbm.Text
                                 End If
                             Else
-                                i3 = Me.AccountCbm.Text
+                                ToTextBox = Me.AccountCbm.Text
 
                             End If
 
 
                             If oai.TatFlag Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, i2, i3, Me.AccountCbm.Text, 0, Format(Me.oMI.ReceivedTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.oMI.ReceivedTime.Date, "dd/MM/yyyy").ToString)
 
                                 Else
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, i2, i3, Me.AccountCbm.Text, 0, Format(Me.oMI.ReceivedTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.oMI.ReceivedTime.Date, "dd/MM/yyyy").ToString)
 
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, i2, i3, Me.AccountCbm.Text, 0, Format(Me.oMI.ReceivedTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.oMI.ReceivedTime.Date, "dd/MM/yyyy").ToString)
 
                             End If
                             If oai.isSAVEDMIS Then
@@ -736,38 +735,38 @@ Partial Public Class frmJalreraMail
                                 End Try
                             End If
                         ElseIf MyItem.ObjectClass = OlObjectClass.olReport Then
-                            Me.oRI = Myeapsel.Item(numMarkCou)
+                            Me.oRI = olSelection.Item(numMarkCou)
                             DocData.reportItemDD = Me.oRI
                             DocData.itemType = 2
-                            i2 = ""
-                            i3 = ""
+                            SubjectStr = ""
+                            ToTextBox = ""
 
                             If Not Me.oRI.Subject Is Nothing Then
                                 If Not IsDBNull(Me.oRI.Subject) Then
                                     If Me.oRI.Subject.ToString <> "" Then
-                                        i2 = Me.oRI.Subject.ToString
+                                        SubjectStr = Me.oRI.Subject.ToString
                                     Else
-                                        i2 = "אישור מסירה"
+                                        SubjectStr = "אישור מסירה"
                                     End If
                                 Else
-                                    i2 = "אישור מסירה"
+                                    SubjectStr = "אישור מסירה"
                                 End If
                             Else
-                                i2 = "אישור מסירה"
+                                SubjectStr = "אישור מסירה"
 
                             End If
 
-                            i3 = Me.AccountCbm.Text
+                            ToTextBox = Me.AccountCbm.Text
                             If oai.TatFlag Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, i2, i3, Me.AccountCbm.Text, 0, Format(Me.oRI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.oRI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                                 Else
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, i2, i3, Me.AccountCbm.Text, 0, Format(Me.oRI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.oRI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, i2, i3, Me.AccountCbm.Text, 0, Format(Me.oRI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.oRI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                             End If
                             If oai.isSAVEDMIS Then
@@ -796,39 +795,39 @@ Partial Public Class frmJalreraMail
                             End If
 
                         ElseIf MyItem.ObjectClass = OlObjectClass.olPost Then
-                            Me.myPI = Myeapsel.Item(numMarkCou)
+                            Me.myPI = olSelection.Item(numMarkCou)
                             DocData.PostItemDD = Me.myPI
                             DocData.itemType = 4
-                            i2 = ""
-                            i3 = ""
+                            SubjectStr = ""
+                            ToTextBox = ""
                             If Not Me.myPI.Subject Is Nothing Then
                                 If Not IsDBNull(Me.myPI.Subject) Then
                                     If Me.myPI.Subject.ToString <> "" Then
-                                        i2 = Me.myPI.Subject.ToString
+                                        SubjectStr = Me.myPI.Subject.ToString
                                     Else
-                                        i2 = "אי-מייל"
+                                        SubjectStr = "אי-מייל"
                                     End If
                                 Else
-                                    i2 = "אי-מייל"
+                                    SubjectStr = "אי-מייל"
                                 End If
                             Else
-                                i2 = "אי-מייל"
+                                SubjectStr = "אי-מייל"
 
                             End If
 
-                            i3 = Me.AccountCbm.Text
+                            ToTextBox = Me.AccountCbm.Text
 
 
                             If oai.TatFlag Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, i2, i3, Me.AccountCbm.Text, 0, Format(Me.myPI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myPI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                                 Else
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, i2, i3, Me.AccountCbm.Text, 0, Format(Me.myPI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myPI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, i2, i3, Me.AccountCbm.Text, 0, Format(Me.myPI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myPI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                             End If
                             If oai.isSAVEDMIS Then
@@ -856,40 +855,40 @@ Partial Public Class frmJalreraMail
                                 End Try
                             End If
                         ElseIf MyItem.ObjectClass = OlObjectClass.olContact Then
-                            Me.myCI = Myeapsel.Item(numMarkCou)
+                            Me.myCI = olSelection.Item(numMarkCou)
                             DocData.ContactItemDD = Me.myCI
                             DocData.itemType = 5
-                            i2 = ""
-                            i3 = ""
+                            SubjectStr = ""
+                            ToTextBox = ""
 
                             If Not Me.myCI.Subject Is Nothing Then
                                 If Not IsDBNull(Me.myCI.Subject) Then
                                     If Me.myCI.Subject.ToString <> "" Then
-                                        i2 = Me.myCI.Subject.ToString
+                                        SubjectStr = Me.myCI.Subject.ToString
                                     Else
-                                        i2 = "איש קשר"
+                                        SubjectStr = "איש קשר"
                                     End If
                                 Else
-                                    i2 = "איש קשר"
+                                    SubjectStr = "איש קשר"
                                 End If
                             Else
-                                i2 = "איש קשר"
+                                SubjectStr = "איש קשר"
 
                             End If
 
-                            i3 = Me.AccountCbm.Text
+                            ToTextBox = Me.AccountCbm.Text
 
 
                             If oai.TatFlag Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, i2, i3, Me.AccountCbm.Text, 0, Format(Me.myCI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myCI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                                 Else
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, i2, i3, Me.AccountCbm.Text, 0, Format(Me.myCI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myCI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, i2, i3, Me.AccountCbm.Text, 0, Format(Me.myCI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myCI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                             End If
                             If oai.isSAVEDMIS Then
@@ -917,39 +916,39 @@ Partial Public Class frmJalreraMail
                                 End Try
                             End If
                         ElseIf MyItem.ObjectClass = OlObjectClass.olAppointment Then
-                            Me.myAI = Myeapsel.Item(numMarkCou)
+                            Me.myAI = olSelection.Item(numMarkCou)
                             DocData.AppointmentItemDD = Me.myAI
                             DocData.itemType = 6
-                            i2 = ""
-                            i3 = ""
+                            SubjectStr = ""
+                            ToTextBox = ""
                             If Not Me.myAI.Subject Is Nothing Then
                                 If Not IsDBNull(Me.myAI.Subject) Then
                                     If Me.myAI.Subject.ToString <> "" Then
-                                        i2 = Me.myAI.Subject.ToString
+                                        SubjectStr = Me.myAI.Subject.ToString
                                     Else
-                                        i2 = "אאוטלוק"
+                                        SubjectStr = "אאוטלוק"
                                     End If
                                 Else
-                                    i2 = "אאוטלוק"
+                                    SubjectStr = "אאוטלוק"
                                 End If
                             Else
-                                i2 = "אאוטלוק"
+                                SubjectStr = "אאוטלוק"
 
                             End If
 
-                            i3 = Me.AccountCbm.Text
+                            ToTextBox = Me.AccountCbm.Text
 
 
                             If oai.TatFlag Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, i2, i3, Me.AccountCbm.Text, 0, Format(Me.myAI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myAI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                                 Else
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, i2, i3, Me.AccountCbm.Text, 0, Format(Me.myAI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myAI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, i2, i3, Me.AccountCbm.Text, 0, Format(Me.myAI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myAI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                             End If
                             If oai.isSAVEDMIS Then
@@ -977,40 +976,40 @@ Partial Public Class frmJalreraMail
                                 End Try
                             End If
                         ElseIf MyItem.ObjectClass = OlObjectClass.olTask Then
-                            Me.myTI = Myeapsel.Item(numMarkCou)
+                            Me.myTI = olSelection.Item(numMarkCou)
                             DocData.TaskItemDD = Me.myTI
 
                             DocData.itemType = 7
-                            i2 = ""
-                            i3 = ""
+                            SubjectStr = ""
+                            ToTextBox = ""
                             If Not Me.myTI.Subject Is Nothing Then
                                 If Not IsDBNull(Me.myTI.Subject) Then
                                     If Me.myTI.Subject.ToString <> "" Then
-                                        i2 = Me.myTI.Subject.ToString
+                                        SubjectStr = Me.myTI.Subject.ToString
                                     Else
-                                        i2 = "מעקב"
+                                        SubjectStr = "מעקב"
                                     End If
                                 Else
-                                    i2 = "מעקב"
+                                    SubjectStr = "מעקב"
                                 End If
                             Else
-                                i2 = "מעקב"
+                                SubjectStr = "מעקב"
 
                             End If
 
-                            i3 = Me.AccountCbm.Text
+                            ToTextBox = Me.AccountCbm.Text
 
 
                             If oai.TatFlag Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, i2, i3, Me.AccountCbm.Text, 0, Format(Me.myTI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myTI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                                 Else
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, i2, i3, Me.AccountCbm.Text, 0, Format(Me.myTI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myTI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, i2, i3, Me.AccountCbm.Text, 0, Format(Me.myTI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myTI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                             End If
                             If oai.isSAVEDMIS Then
@@ -1038,40 +1037,40 @@ Partial Public Class frmJalreraMail
                                 End Try
                             End If
                         ElseIf MyItem.ObjectClass = OlObjectClass.olJournal Then
-                            Me.myJI = Myeapsel.Item(numMarkCou)
+                            Me.myJI = olSelection.Item(numMarkCou)
                             DocData.JournalItemDD = Me.myJI
 
                             DocData.itemType = 8
-                            i2 = ""
-                            i3 = ""
+                            SubjectStr = ""
+                            ToTextBox = ""
                             If Not Me.myJI.Subject Is Nothing Then
                                 If Not IsDBNull(Me.myJI.Subject) Then
                                     If Me.myJI.Subject.ToString <> "" Then
-                                        i2 = Me.myJI.Subject.ToString
+                                        SubjectStr = Me.myJI.Subject.ToString
                                     Else
-                                        i2 = "יומן"
+                                        SubjectStr = "יומן"
                                     End If
                                 Else
-                                    i2 = "יומן"
+                                    SubjectStr = "יומן"
                                 End If
                             Else
-                                i2 = "יומן"
+                                SubjectStr = "יומן"
 
                             End If
 
-                            i3 = Me.AccountCbm.Text
+                            ToTextBox = Me.AccountCbm.Text
 
 
                             If oai.TatFlag Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, i2, i3, Me.AccountCbm.Text, 0, Format(Me.myJI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myJI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                                 Else
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, i2, i3, Me.AccountCbm.Text, 0, Format(Me.myJI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myJI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, i2, i3, Me.AccountCbm.Text, 0, Format(Me.myJI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myJI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                             End If
 
@@ -1100,41 +1099,41 @@ Partial Public Class frmJalreraMail
                                 End Try
                             End If
                         ElseIf MyItem.ObjectClass = OlObjectClass.olDistributionList Then
-                            Me.myDLI = Myeapsel.Item(numMarkCou)
+                            Me.myDLI = olSelection.Item(numMarkCou)
                             DocData.DistListItemDD = Me.myDLI
 
                             DocData.itemType = 9
-                            i2 = ""
-                            i3 = ""
+                            SubjectStr = ""
+                            ToTextBox = ""
 
                             If Not Me.myDLI.Subject Is Nothing Then
                                 If Not IsDBNull(Me.myDLI.Subject) Then
                                     If Me.myDLI.Subject.ToString <> "" Then
-                                        i2 = Me.myDLI.Subject.ToString
+                                        SubjectStr = Me.myDLI.Subject.ToString
                                     Else
-                                        i2 = "אאוטלוק"
+                                        SubjectStr = "אאוטלוק"
                                     End If
                                 Else
-                                    i2 = "אאוטלוק"
+                                    SubjectStr = "אאוטלוק"
                                 End If
                             Else
-                                i2 = "אאוטלוק"
+                                SubjectStr = "אאוטלוק"
 
                             End If
 
 
-                            i3 = Me.AccountCbm.Text
+                            ToTextBox = Me.AccountCbm.Text
 
                             If oai.TatFlag Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, i2, i3, Me.AccountCbm.Text, 0, Format(Me.myDLI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myDLI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                                 Else
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, i2, i3, Me.AccountCbm.Text, 0, Format(Me.myDLI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myDLI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, i2, i3, Me.AccountCbm.Text, 0, Format(Me.myDLI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myDLI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                             End If
 
@@ -1165,76 +1164,76 @@ Partial Public Class frmJalreraMail
                         ElseIf MyItem.ObjectClass = OlObjectClass.olNote Then
                             ' Notes are filed, but unlike the other types their subject is not
                             ' marked.
-                            Me.myNI = Myeapsel.Item(numMarkCou)
+                            Me.myNI = olSelection.Item(numMarkCou)
                             DocData.NoteItemDD = Me.myNI
                             DocData.itemType = 10
-                            i2 = ""
-                            i3 = ""
+                            SubjectStr = ""
+                            ToTextBox = ""
 
                             If Not Me.myNI.Subject Is Nothing Then
                                 If Not IsDBNull(Me.myNI.Subject) Then
                                     If Me.myNI.Subject.ToString <> "" Then
-                                        i2 = Me.myNI.Subject.ToString
+                                        SubjectStr = Me.myNI.Subject.ToString
                                     Else
-                                        i2 = "פתק"
+                                        SubjectStr = "פתק"
                                     End If
                                 Else
-                                    i2 = "פתק"
+                                    SubjectStr = "פתק"
                                 End If
                             Else
-                                i2 = "פתק"
+                                SubjectStr = "פתק"
 
                             End If
 
-                            i3 = Me.AccountCbm.Text
+                            ToTextBox = Me.AccountCbm.Text
 
 
                             If oai.TatFlag Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, i2, i3, Me.AccountCbm.Text, 0, Format(Me.myNI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myNI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                                 Else
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, i2, i3, Me.AccountCbm.Text, 0, Format(Me.myNI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myNI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, i2, i3, Me.AccountCbm.Text, 0, Format(Me.myNI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myNI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                             End If
 
                         ElseIf MyItem.ObjectClass = OlObjectClass.olMeetingRequest Then
-                            Me.myMI = Myeapsel.Item(numMarkCou)
+                            Me.myMI = olSelection.Item(numMarkCou)
                             DocData.MeetingItemDD = Me.myMI
                             DocData.itemType = 11
-                            i2 = ""
-                            i3 = ""
+                            SubjectStr = ""
+                            ToTextBox = ""
                             If Not Me.myMI.Subject Is Nothing Then
                                 If Not IsDBNull(Me.myMI.Subject) Then
                                     If Me.myMI.Subject.ToString <> "" Then
-                                        i2 = Me.myMI.Subject.ToString
+                                        SubjectStr = Me.myMI.Subject.ToString
                                     Else
-                                        i2 = "זימון פגישה"
+                                        SubjectStr = "זימון פגישה"
                                     End If
                                 Else
-                                    i2 = "זימון פגישה"
+                                    SubjectStr = "זימון פגישה"
                                 End If
                             Else
-                                i2 = "זימון פגישה"
+                                SubjectStr = "זימון פגישה"
 
                             End If
 
-                            i3 = Me.AccountCbm.Text
+                            ToTextBox = Me.AccountCbm.Text
 
                             If oai.TatFlag Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, i2, i3, Me.AccountCbm.Text, 0, Format(Me.myMI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myMI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                                 Else
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, i2, i3, Me.AccountCbm.Text, 0, Format(Me.myMI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myMI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, i2, i3, Me.AccountCbm.Text, 0, Format(Me.myMI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myMI.CreationTime.Date, "dd/MM/yyyy").ToString)
 
                             End If
 
@@ -1268,7 +1267,7 @@ Partial Public Class frmJalreraMail
                     End If
 
                 Next
-                Myeapsel = Nothing
+                olSelection = Nothing
                 MyItem = Nothing
 
             Catch ex As Exception
@@ -1280,7 +1279,7 @@ Partial Public Class frmJalreraMail
         End If
         ' The cursor is restored before the closing message. On every path that reaches here the
         ' message is shown and the form closes.
-        Cursor = curcusor
+        Cursor = savedCursor
         Try
             MsgBox("פעולה הסתיימה בהצלחה", MsgBoxStyle.OkOnly, "משפטית")
             Me.Close()

@@ -156,7 +156,6 @@ Partial Public Class frmJalreraMail
         Dim editCombo As ComboBox = TryCast(sender, ComboBox)
         Dim iRec As Long = AttchDataGrid.CurrentRow.Index
 
-        Dim typ As Type = GetType(Long)
         Dim isSubjChng As Boolean = False
         If editCombo.SelectedIndex > -1 Then
             Try
@@ -178,14 +177,14 @@ Partial Public Class frmJalreraMail
             If isSubjChng Then
                 ' Only this row's column-4 cell gets the new items, so other rows keep their own
                 ' sub-subject lists.
-                Dim cell3 As DataGridViewComboBoxCell = DirectCast(AttchDataGrid.Rows(iRec).Cells(4), DataGridViewComboBoxCell)
+                Dim subSubjectCell As DataGridViewComboBoxCell = DirectCast(AttchDataGrid.Rows(iRec).Cells(4), DataGridViewComboBoxCell)
                 Try
 
 
                     colsubsubj.DataSource = Nothing
                     ' Clearing the column's items would clear every row's list, so only shared items are.
                     If colsubsubj.Items.Count > 0 Then colsubsubj.Items.Clear()
-                    cell3.Items.Clear()
+                    subSubjectCell.Items.Clear()
                     RsSubSubj = New ADODB.Recordset
                     ' The chosen subject value is passed as the filter, so only its sub-subjects
                     ' come back.
@@ -194,7 +193,7 @@ Partial Public Class frmJalreraMail
                         RsSubSubj.MoveFirst()
                         Do While RsSubSubj.EOF = False
 
-                            cell3.Items.Add(RsSubSubj.Fields!SubDescription.Value.ToString)
+                            subSubjectCell.Items.Add(RsSubSubj.Fields!SubDescription.Value.ToString)
                             RsSubSubj.MoveNext()
                         Loop
                         ' Rewinds the recordset so later readers start from the first sub-subject.
@@ -220,7 +219,7 @@ Partial Public Class frmJalreraMail
         End If
         ' The original cursor is kept so every exit path, including the early returns, can restore
         ' it.
-        Dim cr1 As Cursor = Me.Cursor
+        Dim savedCursor As Cursor = Me.Cursor
         Me.Cursor = Cursors.WaitCursor
 
 
@@ -252,16 +251,16 @@ Partial Public Class frmJalreraMail
 
             ElseIf ImportAttchBtn.Checked Then
 
-                Dim s1 As String
-                Dim s2 As String
-                Dim sExt As String
-                Dim sType As String
-                Dim sFileDs As String
-                Dim sSubDesc As String
+                Dim DocTypeDoc As String
+                Dim DescriptionDoc As String
+                Dim TypeDoc As String
+                Dim SubjectDoc As String
+                Dim ToTextBox As String
+                Dim TatSbjDoc As String
                 Dim iAttCnt As Integer
 
                 If Not CheckMustFieldsGrid() Then
-                    Me.Cursor = cr1
+                    Me.Cursor = savedCursor
                     Exit Sub
                 End If
                 ' Any exception inside this loop ends it and skips the remaining attachments with
@@ -272,22 +271,22 @@ Partial Public Class frmJalreraMail
                     ' same order as oMI.Attachments.
                     For iAttCnt = 0 To oMI.Attachments.Count - 1
 
-                        s1 = ""
-                        s2 = ""
-                        sType = ""
-                        sFileDs = ""
-                        sSubDesc = ""
+                        DocTypeDoc = ""
+                        DescriptionDoc = ""
+                        SubjectDoc = ""
+                        ToTextBox = ""
+                        TatSbjDoc = ""
                         If AttchDataGrid.Rows(iAttCnt).Cells(0).Value = True Then
                             '' go over all chars from end to start and when reach . get the file type
                             Dim i As Integer
                             ' Scans from the end, so only the text after the last dot counts. For
-                            ' example, "scan.v2.pdf" gives "pdf". A name with no dot leaves sExt
+                            ' example, "scan.v2.pdf" gives "pdf". A name with no dot leaves TypeDoc
                             ' as "", and a name ending in a dot also gives "".
                             For i = oMI.Attachments.Item(iAttCnt + 1).FileName.Length - 1 To 0 Step -1
 
-                                sExt = ""
+                                TypeDoc = ""
                                 If oMI.Attachments.Item(iAttCnt + 1).FileName.Substring(i, 1) = "." Then
-                                    sExt = oMI.Attachments.Item(iAttCnt + 1).FileName.Substring(i + 1, oMI.Attachments.Item(iAttCnt + 1).FileName.Length - 1 - i)
+                                    TypeDoc = oMI.Attachments.Item(iAttCnt + 1).FileName.Substring(i + 1, oMI.Attachments.Item(iAttCnt + 1).FileName.Length - 1 - i)
                                     Exit For
                                 End If
                             Next
@@ -295,34 +294,34 @@ Partial Public Class frmJalreraMail
                             ' Nothing, so a blank per-row value falls back to the form-level
                             ' default, just like an empty cell does.
                             If AttchDataGrid.Rows(iAttCnt).Cells(2).Value <> Nothing Then
-                                s1 = AttchDataGrid.Rows(iAttCnt).Cells(2).Value.ToString
+                                DocTypeDoc = AttchDataGrid.Rows(iAttCnt).Cells(2).Value.ToString
                             Else
-                                s1 = DocTypecmb.Text
+                                DocTypeDoc = DocTypecmb.Text
                             End If
                             If AttchDataGrid.Rows(iAttCnt).Cells(3).Value <> Nothing Then
                                 ' Column 3 is read through FormattedValue, which is the displayed
                                 ' text, while the other columns use the raw Value.
-                                sType = AttchDataGrid.Rows(iAttCnt).Cells(3).FormattedValue.ToString
+                                SubjectDoc = AttchDataGrid.Rows(iAttCnt).Cells(3).FormattedValue.ToString
                             Else
-                                sType = Subjectcmb.Text
+                                SubjectDoc = Subjectcmb.Text
                             End If
                             If AttchDataGrid.Rows(iAttCnt).Cells(4).Value <> Nothing Then
-                                sSubDesc = AttchDataGrid.Rows(iAttCnt).Cells(4).Value.ToString
+                                TatSbjDoc = AttchDataGrid.Rows(iAttCnt).Cells(4).Value.ToString
                             Else
-                                sSubDesc = TatSbjcmb.Text
+                                TatSbjDoc = TatSbjcmb.Text
                             End If
 
                             If AttchDataGrid.Rows(iAttCnt).Cells(6).Value <> Nothing Then
-                                s2 = AttchDataGrid.Rows(iAttCnt).Cells(6).Value.ToString
+                                DescriptionDoc = AttchDataGrid.Rows(iAttCnt).Cells(6).Value.ToString
                             ElseIf cbFileName.Checked Then
-                                s2 = AttchDataGrid.Rows(iAttCnt).Cells(1).Value.ToString
+                                DescriptionDoc = AttchDataGrid.Rows(iAttCnt).Cells(1).Value.ToString
                             Else
-                                s2 = Descrtxt.Text
+                                DescriptionDoc = Descrtxt.Text
                             End If
                             If AttchDataGrid.Rows(iAttCnt).Cells(5).Value <> Nothing Then
-                                sFileDs = AttchDataGrid.Rows(iAttCnt).Cells(5).Value.ToString
+                                ToTextBox = AttchDataGrid.Rows(iAttCnt).Cells(5).Value.ToString
                             Else
-                                sFileDs = txttobox.Text
+                                ToTextBox = txttobox.Text
 
                             End If
 
@@ -337,8 +336,8 @@ Partial Public Class frmJalreraMail
                                     ' The attachment is always filed first in its original form.
                                     ' For a PDF, a signed copy is then filed a second time with
                                     ' the same metadata under the "sgn" extension.
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, sExt, s1, sType, sSubDesc, s2, sFileDs, AccountCbm.Text, iAttCnt + 1, Date_18msk.Text)
-                                    If sExt.ToLower = "pdf" Then
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, TypeDoc, DocTypeDoc, SubjectDoc, TatSbjDoc, DescriptionDoc, ToTextBox, AccountCbm.Text, iAttCnt + 1, Date_18msk.Text)
+                                    If TypeDoc.ToLower = "pdf" Then
                                         DocData.itemType = 15
                                         Try
                                             ' The signer works on fixed file names, so leftovers
@@ -365,18 +364,18 @@ Partial Public Class frmJalreraMail
                                         ' original has already been filed above, and the loop goes
                                         ' on to the next attachment.
                                         If bsigned = False Then
-                                            MsgBox(s2 + " לא מצליח להחתם")
+                                            MsgBox(DescriptionDoc + " לא מצליח להחתם")
                                         Else
 
-                                            DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "sgn", s1, sType, sSubDesc, s2, sFileDs, AccountCbm.Text, iAttCnt + 1, Date_18msk.Text)
+                                            DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "sgn", DocTypeDoc, SubjectDoc, TatSbjDoc, DescriptionDoc, ToTextBox, AccountCbm.Text, iAttCnt + 1, Date_18msk.Text)
                                         End If
                                         DocData.itemType = 1
                                     End If
                                 Else
                                     DocData.toSign = True
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, sExt, s1, sType, sSubDesc, s2, sFileDs, AccountCbm.Text, iAttCnt + 1, Date_18msk.Text)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, TypeDoc, DocTypeDoc, SubjectDoc, TatSbjDoc, DescriptionDoc, ToTextBox, AccountCbm.Text, iAttCnt + 1, Date_18msk.Text)
 
-                                    If sExt.ToLower = "pdf" Then
+                                    If TypeDoc.ToLower = "pdf" Then
                                         DocData.itemType = 15
                                         Try
                                             If System.IO.File.Exists(oai.SignFolder & "\pdftosign.pdf") Then
@@ -396,10 +395,10 @@ Partial Public Class frmJalreraMail
                                         Dim oCon As New ConvertToSign
                                         Dim bsigned As Boolean = oCon.SignPDF("111", oai.SignFolder & "\pdftosign.pdf", oai.SignFolder & "\pdftosign.sgn", "pdftosign", "pdf")
                                         If bsigned = False Then
-                                            MsgBox(s2 + " לא מצליח להחתם")
+                                            MsgBox(DescriptionDoc + " לא מצליח להחתם")
                                         Else
 
-                                            DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "sgn", s1, sType, sSubDesc, s2, sFileDs, AccountCbm.Text, iAttCnt + 1, Date_18msk.Text)
+                                            DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "sgn", DocTypeDoc, SubjectDoc, TatSbjDoc, DescriptionDoc, ToTextBox, AccountCbm.Text, iAttCnt + 1, Date_18msk.Text)
                                         End If
                                         DocData.itemType = 1
                                     End If
@@ -408,8 +407,8 @@ Partial Public Class frmJalreraMail
                             Else
 
                                 DocData.toSign = True
-                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, sExt, s1, sType, sSubDesc, s2, sFileDs, AccountCbm.Text, iAttCnt + 1, Date_18msk.Text)
-                                If sExt.ToLower = "pdf" Then
+                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, TypeDoc, DocTypeDoc, SubjectDoc, TatSbjDoc, DescriptionDoc, ToTextBox, AccountCbm.Text, iAttCnt + 1, Date_18msk.Text)
+                                If TypeDoc.ToLower = "pdf" Then
                                     DocData.itemType = 15
                                     Try
                                         If System.IO.File.Exists(oai.SignFolder & "\pdftosign.pdf") Then
@@ -429,10 +428,10 @@ Partial Public Class frmJalreraMail
                                     Dim oCon As New ConvertToSign
                                     Dim bsigned As Boolean = oCon.SignPDF("111", oai.SignFolder & "\pdftosign.pdf", oai.SignFolder & "\pdftosign.sgn", "pdftosign", "pdf")
                                     If bsigned = False Then
-                                        MsgBox(s2 + " לא מצליח להחתם")
+                                        MsgBox(DescriptionDoc + " לא מצליח להחתם")
                                     Else
 
-                                        DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "sgn", s1, sType, sSubDesc, s2, sFileDs, AccountCbm.Text, iAttCnt + 1, Date_18msk.Text)
+                                        DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "sgn", DocTypeDoc, SubjectDoc, TatSbjDoc, DescriptionDoc, ToTextBox, AccountCbm.Text, iAttCnt + 1, Date_18msk.Text)
                                     End If
                                     DocData.itemType = 1
                                 End If
@@ -442,7 +441,7 @@ Partial Public Class frmJalreraMail
                     Next
                 Catch ex As Exception
                     MsgBox(ex.Message)
-                    Me.Cursor = cr1
+                    Me.Cursor = savedCursor
                     Exit Sub
                 End Try
 
@@ -451,23 +450,23 @@ Partial Public Class frmJalreraMail
 
 
 #Region "saving Msg Into jalrera"
-                Dim s1 As String
-                Dim s2 As String
-                Dim sExt As String
-                Dim sType As String
-                Dim sFileDs As String
-                Dim sSubDesc As String
+                Dim DocTypeDoc As String
+                Dim DescriptionDoc As String
+                Dim TypeDoc As String
+                Dim SubjectDoc As String
+                Dim ToTextBox As String
+                Dim TatSbjDoc As String
                 Dim iAttCnt As Integer
 
                 ' Filing the message itself needs the form-level fields (SetCheckMustFields(2)) as
                 ' well as the grid check. The attachment-only path checks just the grid.
                 If Not SetCheckMustFields(2) Then
-                    Me.Cursor = cr1
+                    Me.Cursor = savedCursor
                     Exit Sub
                 End If
 
                 If Not CheckMustFieldsGrid() Then
-                    Me.Cursor = cr1
+                    Me.Cursor = savedCursor
                     Exit Sub
                 End If
 
@@ -494,57 +493,57 @@ Partial Public Class frmJalreraMail
                 Try
                 For iAttCnt = 0 To oMI.Attachments.Count - 1
 
-                    s1 = ""
-                    s2 = ""
-                    sType = ""
-                    sFileDs = ""
-                    sSubDesc = ""
+                    DocTypeDoc = ""
+                    DescriptionDoc = ""
+                    SubjectDoc = ""
+                    ToTextBox = ""
+                    TatSbjDoc = ""
                     If AttchDataGrid.Rows(iAttCnt).Cells(0).Value = True Then
                         '' go over all chars from end to start and when reach . get the file type
                         Dim i As Integer
                         For i = oMI.Attachments.Item(iAttCnt + 1).FileName.Length - 1 To 0 Step -1
 
-                            sExt = ""
+                            TypeDoc = ""
                             If oMI.Attachments.Item(iAttCnt + 1).FileName.Substring(i, 1) = "." Then
-                                sExt = oMI.Attachments.Item(iAttCnt + 1).FileName.Substring(i + 1, oMI.Attachments.Item(iAttCnt + 1).FileName.Length - 1 - i)
+                                TypeDoc = oMI.Attachments.Item(iAttCnt + 1).FileName.Substring(i + 1, oMI.Attachments.Item(iAttCnt + 1).FileName.Length - 1 - i)
                                 Exit For
                             End If
                         Next
                         If AttchDataGrid.Rows(iAttCnt).Cells(2).Value <> Nothing Then
-                            s1 = AttchDataGrid.Rows(iAttCnt).Cells(2).Value.ToString
+                            DocTypeDoc = AttchDataGrid.Rows(iAttCnt).Cells(2).Value.ToString
                         Else
-                            s1 = DocTypecmb.Text
+                            DocTypeDoc = DocTypecmb.Text
                         End If
                         If AttchDataGrid.Rows(iAttCnt).Cells(3).Value <> Nothing Then
-                            sType = AttchDataGrid.Rows(iAttCnt).Cells(3).FormattedValue.ToString
+                            SubjectDoc = AttchDataGrid.Rows(iAttCnt).Cells(3).FormattedValue.ToString
                         Else
-                            sType = Subjectcmb.Text
+                            SubjectDoc = Subjectcmb.Text
                         End If
                         If AttchDataGrid.Rows(iAttCnt).Cells(4).Value <> Nothing Then
-                            sSubDesc = AttchDataGrid.Rows(iAttCnt).Cells(4).Value.ToString
+                            TatSbjDoc = AttchDataGrid.Rows(iAttCnt).Cells(4).Value.ToString
                         Else
-                            sSubDesc = TatSbjcmb.Text
+                            TatSbjDoc = TatSbjcmb.Text
                         End If
 
                         If AttchDataGrid.Rows(iAttCnt).Cells(6).Value <> Nothing Then
-                            s2 = AttchDataGrid.Rows(iAttCnt).Cells(6).Value.ToString
+                            DescriptionDoc = AttchDataGrid.Rows(iAttCnt).Cells(6).Value.ToString
                         ElseIf cbFileName.Checked Then
-                            s2 = AttchDataGrid.Rows(iAttCnt).Cells(1).Value.ToString
+                            DescriptionDoc = AttchDataGrid.Rows(iAttCnt).Cells(1).Value.ToString
                         Else
-                            s2 = Descrtxt.Text
+                            DescriptionDoc = Descrtxt.Text
                         End If
                         If AttchDataGrid.Rows(iAttCnt).Cells(5).Value <> Nothing Then
-                            sFileDs = AttchDataGrid.Rows(iAttCnt).Cells(5).Value.ToString
+                            ToTextBox = AttchDataGrid.Rows(iAttCnt).Cells(5).Value.ToString
                         Else
-                            sFileDs = txttobox.Text
+                            ToTextBox = txttobox.Text
 
                         End If
                         If oai.TatFlag Then
 
                             If tatcmb.SelectedIndex = -1 Then
                                 DocData.toSign = True
-                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, sExt, s1, sType, sSubDesc, s2, sFileDs, AccountCbm.Text, iAttCnt + 1, Date_18msk.Text)
-                                If sExt.ToLower = "pdf" Then
+                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, TypeDoc, DocTypeDoc, SubjectDoc, TatSbjDoc, DescriptionDoc, ToTextBox, AccountCbm.Text, iAttCnt + 1, Date_18msk.Text)
+                                If TypeDoc.ToLower = "pdf" Then
                                     DocData.itemType = 15
                                     Try
                                         If System.IO.File.Exists(oai.SignFolder & "\pdftosign.pdf") Then
@@ -564,17 +563,17 @@ Partial Public Class frmJalreraMail
                                     Dim oCon As New ConvertToSign
                                     Dim bsigned As Boolean = oCon.SignPDF("111", oai.SignFolder & "\pdftosign.pdf", oai.SignFolder & "\pdftosign.sgn", "pdftosign", "pdf")
                                     If bsigned = False Then
-                                        MsgBox(s2 + " לא מצליח להחתם")
+                                        MsgBox(DescriptionDoc + " לא מצליח להחתם")
                                     Else
 
-                                        DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "sgn", s1, sType, sSubDesc, s2, sFileDs, AccountCbm.Text, iAttCnt + 1, Date_18msk.Text)
+                                        DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "sgn", DocTypeDoc, SubjectDoc, TatSbjDoc, DescriptionDoc, ToTextBox, AccountCbm.Text, iAttCnt + 1, Date_18msk.Text)
                                     End If
                                     DocData.itemType = 1
                                 End If
                             Else
                                 DocData.toSign = True
-                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, sExt, s1, sType, sSubDesc, s2, sFileDs, AccountCbm.Text, iAttCnt + 1, Date_18msk.Text)
-                                If sExt.ToLower = "pdf" Then
+                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, TypeDoc, DocTypeDoc, SubjectDoc, TatSbjDoc, DescriptionDoc, ToTextBox, AccountCbm.Text, iAttCnt + 1, Date_18msk.Text)
+                                If TypeDoc.ToLower = "pdf" Then
                                     DocData.itemType = 15
                                     Try
                                         If System.IO.File.Exists(oai.SignFolder & "\pdftosign.pdf") Then
@@ -594,10 +593,10 @@ Partial Public Class frmJalreraMail
                                     Dim oCon As New ConvertToSign
                                     Dim bsigned As Boolean = oCon.SignPDF("111", oai.SignFolder & "\pdftosign.pdf", oai.SignFolder & "\pdftosign.sgn", "pdftosign", "pdf")
                                     If bsigned = False Then
-                                        MsgBox(s2 + " לא מצליח להחתם")
+                                        MsgBox(DescriptionDoc + " לא מצליח להחתם")
                                     Else
 
-                                        DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "sgn", s1, sType, sSubDesc, s2, sFileDs, AccountCbm.Text, iAttCnt + 1, Date_18msk.Text)
+                                        DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "sgn", DocTypeDoc, SubjectDoc, TatSbjDoc, DescriptionDoc, ToTextBox, AccountCbm.Text, iAttCnt + 1, Date_18msk.Text)
                                     End If
                                     DocData.itemType = 1
                                 End If
@@ -608,8 +607,8 @@ Partial Public Class frmJalreraMail
                         Else
 
                             DocData.toSign = True
-                            DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, sExt, s1, sType, sSubDesc, s2, sFileDs, AccountCbm.Text, iAttCnt + 1, Date_18msk.Text)
-                            If sExt.ToLower = "pdf" Then
+                            DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, TypeDoc, DocTypeDoc, SubjectDoc, TatSbjDoc, DescriptionDoc, ToTextBox, AccountCbm.Text, iAttCnt + 1, Date_18msk.Text)
+                            If TypeDoc.ToLower = "pdf" Then
                                 DocData.itemType = 15
                                 Try
                                     If System.IO.File.Exists(oai.SignFolder & "\pdftosign.pdf") Then
@@ -629,10 +628,10 @@ Partial Public Class frmJalreraMail
                                 Dim oCon As New ConvertToSign
                                 Dim bsigned As Boolean = oCon.SignPDF("111", oai.SignFolder & "\pdftosign.pdf", oai.SignFolder & "\pdftosign.sgn", "pdftosign", "pdf")
                                 If bsigned = False Then
-                                    MsgBox(s2 + " לא מצליח להחתם")
+                                    MsgBox(DescriptionDoc + " לא מצליח להחתם")
                                 Else
 
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "sgn", s1, sType, sSubDesc, s2, sFileDs, AccountCbm.Text, iAttCnt + 1, Date_18msk.Text)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "sgn", DocTypeDoc, SubjectDoc, TatSbjDoc, DescriptionDoc, ToTextBox, AccountCbm.Text, iAttCnt + 1, Date_18msk.Text)
                                 End If
                                 DocData.itemType = 1
                             End If
@@ -644,7 +643,7 @@ Partial Public Class frmJalreraMail
                 Next
                 Catch ex As Exception
                     MsgBox(ex.Message)
-                    Me.Cursor = cr1
+                    Me.Cursor = savedCursor
                     Exit Sub
                 End Try
 
@@ -683,7 +682,7 @@ Partial Public Class frmJalreraMail
         End If
         ' The cursor is restored before the modal message so the user does not see the wait cursor
         ' over it.
-        Me.Cursor = cr1
+        Me.Cursor = savedCursor
         Try
 
             MsgBox("פעולה הסתיימה בהצלחה", MsgBoxStyle.OkOnly, "משפטית")
