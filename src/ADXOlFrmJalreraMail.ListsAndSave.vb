@@ -441,7 +441,7 @@ exit_function:
     ''' <summary>
     ''' After this, any handler that uses oai throws until ADXBeforeFormShow assigns it again.
     ''' </summary>
-    Private Sub frmJalreraMail_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
+    Private Sub ADXOlFrmJalreraMail_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         oai.closeConnection()
         oai = Nothing
 

@@ -618,24 +618,24 @@ Partial Public Class ADXOlFrmJalreraMail
                     ' key and the system number are passed as parameters, not joined into the SQL
                     ' text.
                     Dim strSQL As String = "SELECT * FROM tlb015 WHERE [file_no_011] = ? AND  [tax_year_001] = '0001' AND [system_no_001]= ? AND [LawyerInCharge]= -1"
-                    Dim cmdPayee As New ADODB.Command
-                    cmdPayee.ActiveConnection = oai.oleDbConn
-                    cmdPayee.CommandText = strSQL
+                    Dim cmdLawyer As New ADODB.Command
+                    cmdLawyer.ActiveConnection = oai.oleDbConn
+                    cmdLawyer.CommandText = strSQL
                     ' The ? placeholders are positional. The parameters must be appended in the
                     ' same order as in the SQL: the file first, then the system.
-                    cmdPayee.Parameters.Append(cmdPayee.CreateParameter("file_no_011", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, 255, Filecmb.SelectedValue.ToString))
-                    cmdPayee.Parameters.Append(cmdPayee.CreateParameter("system_no_001", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, 255, oai.currSys))
-                    Dim RsPayee As New ADODB.Recordset
-                    RsPayee.Open(cmdPayee, , ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
+                    cmdLawyer.Parameters.Append(cmdLawyer.CreateParameter("file_no_011", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, 255, Filecmb.SelectedValue.ToString))
+                    cmdLawyer.Parameters.Append(cmdLawyer.CreateParameter("system_no_001", ADODB.DataTypeEnum.adVarWChar, ADODB.ParameterDirectionEnum.adParamInput, 255, oai.currSys))
+                    Dim RsLawyer As New ADODB.Recordset
+                    RsLawyer.Open(cmdLawyer, , ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic)
                     ' Only the first matching row is used if several workers are flagged.
-                    If Not RsPayee.EOF Then
-                        RsPayee.MoveFirst()
-                        If Not IsDBNull(RsPayee.Fields("Account_No_001").Value.ToString) Then
-                            myAccount = RsPayee.Fields("Account_No_001").Value.ToString
+                    If Not RsLawyer.EOF Then
+                        RsLawyer.MoveFirst()
+                        If Not IsDBNull(RsLawyer.Fields("Account_No_001").Value.ToString) Then
+                            myAccount = RsLawyer.Fields("Account_No_001").Value.ToString
                         End If
                     End If
-                    RsPayee.Close()
-                    RsPayee = Nothing
+                    RsLawyer.Close()
+                    RsLawyer = Nothing
                     ' Called even when no lawyer was found, with an empty account. Any error is
                     ' shown and skips this call.
                     SetWorkerToSendMsg(myAccount)

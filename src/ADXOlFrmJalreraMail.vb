@@ -3,7 +3,6 @@ Imports System.Data.OleDb
 Imports System.Windows.Forms.CheckState
 Imports system.Net.Mail
 Imports Microsoft.Office.Interop
-Imports MelleDex.JalreraModule
 Imports Outlook = Microsoft.Office.Interop.Outlook
 Imports AddinExpress.MSO
 Imports System.Runtime.InteropServices.Marshal

@@ -77,12 +77,8 @@ Public Class JalreraDocData
     ''' </summary>
     Public Sub SaveFileInJalrera(ByVal account_rl As String, ByVal file_rl As String, ByVal fileType As String, ByVal docT As String, ByVal docS As String, ByVal docSS As String, ByVal desc As String, ByVal towhom As String, ByVal work As String, ByVal attNo As Integer, ByVal dt As String)
         Dim fullPath As String
-        Dim ahiddenName As String
-        Dim uhiddenName As String
         Dim i As Integer
         Dim outString As Integer
-        Dim SecurityStr As String
-        Dim errStr As String
         Dim DirStr As String
         Dim Year As String
         Dim Month As String
@@ -121,7 +117,6 @@ Public Class JalreraDocData
         End Try
         Try
             Dim AccountStr As String
-            Dim fileStr As String
             Dim result As ADODB.Recordset
             ' Quotes are doubled so the values can sit inside SQL literals. If no row matches,
             ' Account_noStr keeps whatever value it already held, because it is a public field.
@@ -799,7 +794,6 @@ L1:
     ''' </summary>
     Public Function f_new_dir() As String
         Dim objRs As New ADODB.Recordset
-        Dim recNo As Integer
         Dim ellocation As String
         Dim dirStr As String
         Dim sw As String
@@ -972,7 +966,6 @@ lerDone:
         Dim wordRs As New ADODB.Recordset
         Dim objCreditRs As New ADODB.Recordset
         Dim lerStr As String
-        Dim txt As String
         Dim strDate As String
         Try
             FirstRs = oai.GetRecordsetToForm("SELECT * FROM TLB035_Word_doc WHERE [Tax_Year_001] = '0002' AND  [System_No] = '" & Replace(oai.currSys, "'", "''") & "' AND [Account_No_001]= '" & Replace(cust_str, "'", "''") & "' AND [File_No] = '" & Replace(file_str, "'", "''") & "'", "TLB035_Word_doc", 1, "", "", False)

@@ -1,5 +1,4 @@
 Imports Outlook = Microsoft.Office.Interop.Outlook
-Imports Word = Microsoft.Office.Interop.Word
 Imports Microsoft.Win32
 Imports System.Runtime.InteropServices
 Imports AddinExpress.MSO

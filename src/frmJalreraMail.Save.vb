@@ -2,7 +2,6 @@ Option Compare Text
 Imports System.Data.SqlClient
 Imports System.Drawing.Printing
 Imports System.Runtime.InteropServices.Marshal
-Imports Microsoft.Office.Core
 
 Partial Class frmJalreraMail
     Inherits System.Windows.Forms.Form
@@ -1030,7 +1029,7 @@ Partial Class frmJalreraMail
         ' The cursor is restored and the success message is shown whenever execution gets here.
         Me.Cursor = savedCursor
         Try
-            MsgBox("פעולה הסתיימה בהצלחה", 0, "משפטית")
+            MsgBox("פעולה הסתיימה בהצלחה", MsgBoxStyle.OkOnly, "משפטית")
             ' The form closes only after the user dismisses the message box.
             Me.Close()
         Catch ex As Exception
