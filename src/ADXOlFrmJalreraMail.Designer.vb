@@ -1,5 +1,5 @@
 Imports Microsoft.Office.Interop.Outlook
-Imports System.runtime.InteropServices
+Imports System.Runtime.InteropServices
 
 
 Partial Class ADXOlFrmJalreraMail

@@ -1,7 +1,7 @@
 #Region "Imports"
 Imports System.Data.OleDb
 Imports System.Windows.Forms.CheckState
-Imports system.Net.Mail
+Imports System.Net.Mail
 Imports Microsoft.Office.Interop
 Imports Outlook = Microsoft.Office.Interop.Outlook
 Imports AddinExpress.MSO

@@ -710,7 +710,7 @@ lerDocDone:
         F_BringDocNumber = resultStr
     End Function
     Public Function F_LocationStr(ByVal locationstr As String, ByVal sulam As String) As String
-        On Error GoTo L1
+        On Error GoTo lerError
         Dim i As Integer
         Dim n As Integer
         Dim s As String
@@ -781,11 +781,11 @@ startletter:
         Loop While i <= n
         F_LocationStr = locationstr
         Exit Function
-L0:
+lerDone:
         Exit Function
 ' On any error the function returns Nothing, not a partly converted string.
-L1:
-        Resume L0
+lerError:
+        Resume lerDone
     End Function
     ''' <summary>
     ''' Builds the account folder and, when there is a file number, the file folder under Word_Dir.

@@ -38,7 +38,7 @@ Partial Public Class frmJalreraMail
                 Exit Sub
             End If
 
-            iF Not IsDBNull(cbSystem.SelectedValue.ToString) Then
+            If Not IsDBNull(cbSystem.SelectedValue.ToString) Then
                 ' Lists are reloaded only when the selected system differs from oai.currSys or
                 ' changedatabase forces it. The flag is cleared so a forced reload happens only
                 ' once.
