@@ -135,7 +135,7 @@ Partial Public Class ADXOlFrmJalreraMail
     ''' </summary>
     Private Sub Custcmb_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Custcmb.KeyDown
 
-        Dim myerr As Integer
+        Dim errNum As Integer
         ' If the lookup throws, custRs stays this unopened recordset. Reading EOF on it below then
         ' fails and shows the second message instead of filling the list.
         custRs = New ADODB.Recordset
@@ -148,44 +148,44 @@ Partial Public Class ADXOlFrmJalreraMail
                 Exit Sub
             Else
                 Try
-                    myerr = 1
+                    errNum = 1
                     ' The DataSource must be cleared before Items.Clear, because a ComboBox
                     ' refuses to modify Items while it is data bound.
                     Custcmb.DataSource = Nothing
-                    myerr = 2
+                    errNum = 2
                     Custcmb.Items.Clear()
-                    myerr = 3
+                    errNum = 3
                     arrCust = New ArrayList
-                    myerr = 4
+                    errNum = 4
                     ' The label text decides the search: type 1 by name, type 2 by number. The
                     ' last argument passes incCloseFile to include closed files.
                     If lblCust.Text = "שם לקוח" Then
-                        myerr = 5
+                        errNum = 5
                         If incCloseFile.Checked Then
-                            myerr = 6
+                            errNum = 6
                             custRs = oai.GetRecordsetToForm(Custcmb.Text, "Custcmb", 1, "", "", True)
-                            myerr = 7
+                            errNum = 7
                         Else
-                            myerr = 8
+                            errNum = 8
                             custRs = oai.GetRecordsetToForm(Custcmb.Text, "Custcmb", 1, "", "", False)
-                            myerr = 9
+                            errNum = 9
                         End If
                     Else
-                        myerr = 10
+                        errNum = 10
                         If incCloseFile.Checked Then
-                            myerr = 11
+                            errNum = 11
                             custRs = oai.GetRecordsetToForm(Custcmb.Text, "Custcmb", 2, "", "", True)
-                            myerr = 12
+                            errNum = 12
                         Else
-                            myerr = 13
+                            errNum = 13
                             custRs = oai.GetRecordsetToForm(Custcmb.Text, "Custcmb", 2, "", "", False)
-                            myerr = 14
+                            errNum = 14
                         End If
-                        myerr = 15
+                        errNum = 15
                     End If
-                    myerr = 16
+                    errNum = 16
                 Catch ex As Exception
-                    MsgBox(ex.Message & "errnum = " & myerr & " -  oai - Custcmb_KeyDown")
+                    MsgBox(ex.Message & "errnum = " & errNum & " -  oai - Custcmb_KeyDown")
                 End Try
 
                 Try
