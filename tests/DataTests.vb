@@ -1,4 +1,4 @@
-''' <summary>The office database as the jobs read and write it: the lists, the document numbers and the document rows.</summary>
+''' <summary>The office database as the forms read and write it: the lists, the document numbers and the document rows.</summary>
 Public Class DataTests
 
     Private Shared Function Column(ByVal rs As ADODB.Recordset, ByVal name As String) As List(Of String)
