@@ -277,9 +277,9 @@ Partial Public Class frmJalreraMail
                                 ' In this custom format the slash is replaced by the current
                                 ' culture's date separator. The result is a two-digit day, a
                                 ' two-digit month and a four-digit year.
-                                Date_18msk.Text = Format(oMI.ReceivedTime.Date, "dd/MM/yyyy").ToString
+                                Date_18msk.Text = Format(oMI.ReceivedTime.Date, "dd/MM/yyyy")
                             Else
-                                Date_18msk.Text = Format(Now(), "dd/MM/yyyy").ToString
+                                Date_18msk.Text = Format(Now(), "dd/MM/yyyy")
                             End If
 
                         Catch ex As Exception
@@ -302,9 +302,9 @@ Partial Public Class frmJalreraMail
                         End Try
                         Try
                             If oRI.CreationTime.ToString <> "" And oRI.CreationTime < dateCheck Then
-                                Date_18msk.Text = Format(oRI.CreationTime.Date, "dd/MM/yyyy").ToString
+                                Date_18msk.Text = Format(oRI.CreationTime.Date, "dd/MM/yyyy")
                             Else
-                                Date_18msk.Text = Format(Now(), "dd/MM/yyyy").ToString
+                                Date_18msk.Text = Format(Now(), "dd/MM/yyyy")
                             End If
                         Catch ex As Exception
                             MsgBox(ex.Message & " DataLoad 3 ")
@@ -323,9 +323,9 @@ Partial Public Class frmJalreraMail
                         End Try
                         Try
                             If MyItemDoc.CreationTime.ToString <> "" And MyItemDoc.CreationTime < dateCheck Then
-                                Date_18msk.Text = Format(MyItemDoc.CreationTime.Date, "dd/MM/yyyy").ToString
+                                Date_18msk.Text = Format(MyItemDoc.CreationTime.Date, "dd/MM/yyyy")
                             Else
-                                Date_18msk.Text = Format(Now(), "dd/MM/yyyy").ToString
+                                Date_18msk.Text = Format(Now(), "dd/MM/yyyy")
                             End If
                         Catch ex As Exception
                             MsgBox(ex.Message & " DataLoad 5 ")
@@ -344,12 +344,12 @@ Partial Public Class frmJalreraMail
                         End Try
                         Try
                             If myPI.CreationTime.ToString <> "" And myPI.CreationTime < dateCheck Then
-                                Date_18msk.Text = Format(myPI.CreationTime.Date, "dd/MM/yyyy").ToString
+                                Date_18msk.Text = Format(myPI.CreationTime.Date, "dd/MM/yyyy")
                             Else
-                                Date_18msk.Text = Format(Now(), "dd/MM/yyyy").ToString
+                                Date_18msk.Text = Format(Now(), "dd/MM/yyyy")
                             End If
                         Catch ex As Exception
-                            Date_18msk.Text = Format(Now(), "dd/MM/yyyy").ToString
+                            Date_18msk.Text = Format(Now(), "dd/MM/yyyy")
                         End Try
 
                     ElseIf itemType = 5 Then
@@ -365,12 +365,12 @@ Partial Public Class frmJalreraMail
                         End Try
                         Try
                             If myCI.CreationTime.ToString <> "" And myCI.CreationTime < dateCheck Then
-                                Date_18msk.Text = Format(myCI.CreationTime.Date, "dd/MM/yyyy").ToString
+                                Date_18msk.Text = Format(myCI.CreationTime.Date, "dd/MM/yyyy")
                             Else
-                                Date_18msk.Text = Format(Now(), "dd/MM/yyyy").ToString
+                                Date_18msk.Text = Format(Now(), "dd/MM/yyyy")
                             End If
                         Catch ex As Exception
-                            Date_18msk.Text = Format(Now(), "dd/MM/yyyy").ToString
+                            Date_18msk.Text = Format(Now(), "dd/MM/yyyy")
                         End Try
 
                     ElseIf itemType = 6 Then
@@ -386,12 +386,12 @@ Partial Public Class frmJalreraMail
                         End Try
                         Try
                             If myAI.CreationTime.ToString <> "" And myAI.CreationTime < dateCheck Then
-                                Date_18msk.Text = Format(myAI.CreationTime.Date, "dd/MM/yyyy").ToString
+                                Date_18msk.Text = Format(myAI.CreationTime.Date, "dd/MM/yyyy")
                             Else
-                                Date_18msk.Text = Format(Now(), "dd/MM/yyyy").ToString
+                                Date_18msk.Text = Format(Now(), "dd/MM/yyyy")
                             End If
                         Catch ex As Exception
-                            Date_18msk.Text = Format(Now(), "dd/MM/yyyy").ToString
+                            Date_18msk.Text = Format(Now(), "dd/MM/yyyy")
                         End Try
 
                     ElseIf itemType = 7 Then
@@ -407,12 +407,12 @@ Partial Public Class frmJalreraMail
                         End Try
                         Try
                             If myTI.CreationTime.ToString <> "" And myTI.CreationTime < dateCheck Then
-                                Date_18msk.Text = Format(myTI.CreationTime.Date, "dd/MM/yyyy").ToString
+                                Date_18msk.Text = Format(myTI.CreationTime.Date, "dd/MM/yyyy")
                             Else
-                                Date_18msk.Text = Format(Now(), "dd/MM/yyyy").ToString
+                                Date_18msk.Text = Format(Now(), "dd/MM/yyyy")
                             End If
                         Catch ex As Exception
-                            Date_18msk.Text = Format(Now(), "dd/MM/yyyy").ToString
+                            Date_18msk.Text = Format(Now(), "dd/MM/yyyy")
                         End Try
 
                     ElseIf itemType = 8 Then
@@ -428,12 +428,12 @@ Partial Public Class frmJalreraMail
                         End Try
                         Try
                             If myJI.CreationTime.ToString <> "" And myJI.CreationTime < dateCheck Then
-                                Date_18msk.Text = Format(myJI.CreationTime.Date, "dd/MM/yyyy").ToString
+                                Date_18msk.Text = Format(myJI.CreationTime.Date, "dd/MM/yyyy")
                             Else
-                                Date_18msk.Text = Format(Now(), "dd/MM/yyyy").ToString
+                                Date_18msk.Text = Format(Now(), "dd/MM/yyyy")
                             End If
                         Catch ex As Exception
-                            Date_18msk.Text = Format(Now(), "dd/MM/yyyy").ToString
+                            Date_18msk.Text = Format(Now(), "dd/MM/yyyy")
                         End Try
 
                     ElseIf itemType = 9 Then
@@ -449,12 +449,12 @@ Partial Public Class frmJalreraMail
                         End Try
                         Try
                             If myDLI.CreationTime.ToString <> "" And myDLI.CreationTime < dateCheck Then
-                                Date_18msk.Text = Format(myDLI.CreationTime.Date, "dd/MM/yyyy").ToString
+                                Date_18msk.Text = Format(myDLI.CreationTime.Date, "dd/MM/yyyy")
                             Else
-                                Date_18msk.Text = Format(Now(), "dd/MM/yyyy").ToString
+                                Date_18msk.Text = Format(Now(), "dd/MM/yyyy")
                             End If
                         Catch ex As Exception
-                            Date_18msk.Text = Format(Now(), "dd/MM/yyyy").ToString
+                            Date_18msk.Text = Format(Now(), "dd/MM/yyyy")
                         End Try
 
                     ElseIf itemType = 10 Then
@@ -470,12 +470,12 @@ Partial Public Class frmJalreraMail
                         End Try
                         Try
                             If myNI.CreationTime.ToString <> "" And myNI.CreationTime < dateCheck Then
-                                Date_18msk.Text = Format(myNI.CreationTime.Date, "dd/MM/yyyy").ToString
+                                Date_18msk.Text = Format(myNI.CreationTime.Date, "dd/MM/yyyy")
                             Else
-                                Date_18msk.Text = Format(Now(), "dd/MM/yyyy").ToString
+                                Date_18msk.Text = Format(Now(), "dd/MM/yyyy")
                             End If
                         Catch ex As Exception
-                            Date_18msk.Text = Format(Now(), "dd/MM/yyyy").ToString
+                            Date_18msk.Text = Format(Now(), "dd/MM/yyyy")
                         End Try
 
                     ElseIf itemType = 11 Then
@@ -491,12 +491,12 @@ Partial Public Class frmJalreraMail
                         End Try
                         Try
                             If myMI.CreationTime.ToString <> "" And myMI.CreationTime < dateCheck Then
-                                Date_18msk.Text = Format(myMI.CreationTime.Date, "dd/MM/yyyy").ToString
+                                Date_18msk.Text = Format(myMI.CreationTime.Date, "dd/MM/yyyy")
                             Else
-                                Date_18msk.Text = Format(Now(), "dd/MM/yyyy").ToString
+                                Date_18msk.Text = Format(Now(), "dd/MM/yyyy")
                             End If
                         Catch ex As Exception
-                            Date_18msk.Text = Format(Now(), "dd/MM/yyyy").ToString
+                            Date_18msk.Text = Format(Now(), "dd/MM/yyyy")
                         End Try
 
                     End If
@@ -571,7 +571,7 @@ Partial Public Class frmJalreraMail
         Catch ex As SqlException
             ' Only SqlException is handled here. Other exceptions thrown outside the inner Try
             ' blocks propagate to the caller.
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
         End Try
 
     End Sub

@@ -105,7 +105,7 @@ Partial Public Class frmJalreraMail
             CustRs.Fields("L_Account_No_001").Value = WorkerNo
 
             ' Uses a 24-hour clock, so 2:05 pm is stored as "14:05".
-            Dim structime As String = Format(Now, "HH:mm").ToString()
+            Dim structime As String = Format(Now, "HH:mm")
             CustRs.Fields("Time").Value = structime
 
             CustRs.Fields("Remarks").Value = MsgText.ToString
@@ -206,7 +206,7 @@ Partial Public Class frmJalreraMail
             oai.Setdcfn2()
 
         Catch ex As Exception
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
         End Try
 
         If numSelectedMails = 1 And itemType = 1 Then

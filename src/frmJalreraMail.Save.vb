@@ -59,7 +59,7 @@ Partial Class frmJalreraMail
             ' A failure here is shown to the user, but filing still goes on.
             oai.Setdcfn2()
         Catch ex As Exception
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
         End Try
 
         ' Single-mail path. itemType 1 is the code this handler uses for a MailItem everywhere it
@@ -439,13 +439,13 @@ Partial Class frmJalreraMail
                                     ' Date_18msk. Format with "dd/MM/yyyy" turns 5 March 2024 into
                                     ' "05/03/2024", but in .NET "/" is replaced by the current
                                     ' culture's date separator.
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, TypeDoc, DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(MyItemDoc.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, TypeDoc, DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(MyItemDoc.CreationTime.Date, "dd/MM/yyyy"))
 
                                 Else
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, TypeDoc, DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(MyItemDoc.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, TypeDoc, DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(MyItemDoc.CreationTime.Date, "dd/MM/yyyy"))
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, TypeDoc, DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(MyItemDoc.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, TypeDoc, DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(MyItemDoc.CreationTime.Date, "dd/MM/yyyy"))
                             End If
 
                             If oai.isSAVEDMIS Then
@@ -520,13 +520,13 @@ Partial Class frmJalreraMail
 
                             If oai.TatFlag = True Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(oMI.ReceivedTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(oMI.ReceivedTime.Date, "dd/MM/yyyy"))
                                 Else
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(oMI.ReceivedTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(oMI.ReceivedTime.Date, "dd/MM/yyyy"))
                                 End If
 
                             Else
-                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(oMI.ReceivedTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(oMI.ReceivedTime.Date, "dd/MM/yyyy"))
 
                             End If
 
@@ -576,14 +576,14 @@ Partial Class frmJalreraMail
                             ToTextBox = AccountCbm.Text
                             If oai.TatFlag = True Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(oRI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(oRI.CreationTime.Date, "dd/MM/yyyy"))
 
                                 Else
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(oRI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(oRI.CreationTime.Date, "dd/MM/yyyy"))
                                 End If
 
                             Else
-                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(oRI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(oRI.CreationTime.Date, "dd/MM/yyyy"))
 
                             End If
 
@@ -630,12 +630,12 @@ Partial Class frmJalreraMail
                             ToTextBox = AccountCbm.Text
                             If oai.TatFlag = True Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myPI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myPI.CreationTime.Date, "dd/MM/yyyy"))
                                 Else
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myPI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myPI.CreationTime.Date, "dd/MM/yyyy"))
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myPI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myPI.CreationTime.Date, "dd/MM/yyyy"))
                             End If
 
 
@@ -681,13 +681,13 @@ Partial Class frmJalreraMail
                             ToTextBox = AccountCbm.Text
                             If oai.TatFlag = True Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myCI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myCI.CreationTime.Date, "dd/MM/yyyy"))
 
                                 Else
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myCI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myCI.CreationTime.Date, "dd/MM/yyyy"))
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myCI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myCI.CreationTime.Date, "dd/MM/yyyy"))
                             End If
 
 
@@ -733,13 +733,13 @@ Partial Class frmJalreraMail
                             ToTextBox = AccountCbm.Text
                             If oai.TatFlag = True Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myAI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myAI.CreationTime.Date, "dd/MM/yyyy"))
                                 Else
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myAI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myAI.CreationTime.Date, "dd/MM/yyyy"))
 
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myAI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myAI.CreationTime.Date, "dd/MM/yyyy"))
 
                             End If
 
@@ -786,12 +786,12 @@ Partial Class frmJalreraMail
                             ToTextBox = AccountCbm.Text
                             If oai.TatFlag = True Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myTI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myTI.CreationTime.Date, "dd/MM/yyyy"))
                                 Else
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myTI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myTI.CreationTime.Date, "dd/MM/yyyy"))
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myTI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myTI.CreationTime.Date, "dd/MM/yyyy"))
                             End If
 
                             If oai.isSAVEDMIS Then
@@ -836,13 +836,13 @@ Partial Class frmJalreraMail
                             ToTextBox = AccountCbm.Text
                             If oai.TatFlag = True Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myJI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myJI.CreationTime.Date, "dd/MM/yyyy"))
                                 Else
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myJI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myJI.CreationTime.Date, "dd/MM/yyyy"))
 
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myJI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myJI.CreationTime.Date, "dd/MM/yyyy"))
 
                             End If
 
@@ -888,14 +888,14 @@ Partial Class frmJalreraMail
                             ToTextBox = AccountCbm.Text
                             If oai.TatFlag = True Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myDLI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myDLI.CreationTime.Date, "dd/MM/yyyy"))
 
                                 Else
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myDLI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myDLI.CreationTime.Date, "dd/MM/yyyy"))
 
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myDLI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myDLI.CreationTime.Date, "dd/MM/yyyy"))
 
                             End If
 
@@ -946,14 +946,14 @@ Partial Class frmJalreraMail
                             ToTextBox = AccountCbm.Text
                             If oai.TatFlag = True Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myNI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myNI.CreationTime.Date, "dd/MM/yyyy"))
 
                                 Else
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myNI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myNI.CreationTime.Date, "dd/MM/yyyy"))
 
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myNI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myNI.CreationTime.Date, "dd/MM/yyyy"))
 
                             End If
 
@@ -979,14 +979,14 @@ Partial Class frmJalreraMail
                             ToTextBox = AccountCbm.Text
                             If oai.TatFlag = True Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myMI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myMI.CreationTime.Date, "dd/MM/yyyy"))
 
                                 Else
-                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myMI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, tatcmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myMI.CreationTime.Date, "dd/MM/yyyy"))
 
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myMI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Custcmb.SelectedValue.ToString, Filecmb.SelectedValue.ToString, "msg", DocTypecmb.Text, Subjectcmb.Text, TatSbjcmb.Text, SubjectStr, ToTextBox, AccountCbm.Text, 0, Format(myMI.CreationTime.Date, "dd/MM/yyyy"))
 
                             End If
 

@@ -23,7 +23,7 @@ Partial Public Class frmJalreraMail
             ' A failure here is shown but does not stop the filing.
             Me.oai.Setdcfn2()
         Catch ex As Exception
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
         End Try
         Try
             ' Only sets the flag; an unchecked box leaves DocData.SecretDoc as it was.
@@ -618,14 +618,14 @@ Partial Public Class frmJalreraMail
                                 ' Multi-item filings date each item from its own CreationTime
                                 ' (ReceivedTime for mail), day first and four-digit year. The date
                                 ' box used for a single mail is ignored here.
-                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, TypeDoc, Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.MyItemDoc.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, TypeDoc, Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.MyItemDoc.CreationTime.Date, "dd/MM/yyyy"))
 
                             Else
-                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, TypeDoc, Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.MyItemDoc.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, TypeDoc, Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.MyItemDoc.CreationTime.Date, "dd/MM/yyyy"))
 
                             End If
                         Else
-                            DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, TypeDoc, Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.MyItemDoc.CreationTime.Date, "dd/MM/yyyy").ToString)
+                            DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, TypeDoc, Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.MyItemDoc.CreationTime.Date, "dd/MM/yyyy"))
 
                         End If
 
@@ -700,14 +700,14 @@ Partial Public Class frmJalreraMail
 
                             If oai.TatFlag Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.oMI.ReceivedTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.oMI.ReceivedTime.Date, "dd/MM/yyyy"))
 
                                 Else
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.oMI.ReceivedTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.oMI.ReceivedTime.Date, "dd/MM/yyyy"))
 
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.oMI.ReceivedTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.oMI.ReceivedTime.Date, "dd/MM/yyyy"))
 
                             End If
                             If oai.isSAVEDMIS Then
@@ -759,14 +759,14 @@ Partial Public Class frmJalreraMail
                             ToTextBox = Me.AccountCbm.Text
                             If oai.TatFlag Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.oRI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.oRI.CreationTime.Date, "dd/MM/yyyy"))
 
                                 Else
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.oRI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.oRI.CreationTime.Date, "dd/MM/yyyy"))
 
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.oRI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.oRI.CreationTime.Date, "dd/MM/yyyy"))
 
                             End If
                             If oai.isSAVEDMIS Then
@@ -820,14 +820,14 @@ Partial Public Class frmJalreraMail
 
                             If oai.TatFlag Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myPI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myPI.CreationTime.Date, "dd/MM/yyyy"))
 
                                 Else
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myPI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myPI.CreationTime.Date, "dd/MM/yyyy"))
 
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myPI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myPI.CreationTime.Date, "dd/MM/yyyy"))
 
                             End If
                             If oai.isSAVEDMIS Then
@@ -881,14 +881,14 @@ Partial Public Class frmJalreraMail
 
                             If oai.TatFlag Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myCI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myCI.CreationTime.Date, "dd/MM/yyyy"))
 
                                 Else
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myCI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myCI.CreationTime.Date, "dd/MM/yyyy"))
 
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myCI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myCI.CreationTime.Date, "dd/MM/yyyy"))
 
                             End If
                             If oai.isSAVEDMIS Then
@@ -941,14 +941,14 @@ Partial Public Class frmJalreraMail
 
                             If oai.TatFlag Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myAI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myAI.CreationTime.Date, "dd/MM/yyyy"))
 
                                 Else
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myAI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myAI.CreationTime.Date, "dd/MM/yyyy"))
 
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myAI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myAI.CreationTime.Date, "dd/MM/yyyy"))
 
                             End If
                             If oai.isSAVEDMIS Then
@@ -1002,14 +1002,14 @@ Partial Public Class frmJalreraMail
 
                             If oai.TatFlag Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myTI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myTI.CreationTime.Date, "dd/MM/yyyy"))
 
                                 Else
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myTI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myTI.CreationTime.Date, "dd/MM/yyyy"))
 
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myTI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myTI.CreationTime.Date, "dd/MM/yyyy"))
 
                             End If
                             If oai.isSAVEDMIS Then
@@ -1063,14 +1063,14 @@ Partial Public Class frmJalreraMail
 
                             If oai.TatFlag Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myJI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myJI.CreationTime.Date, "dd/MM/yyyy"))
 
                                 Else
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myJI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myJI.CreationTime.Date, "dd/MM/yyyy"))
 
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myJI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myJI.CreationTime.Date, "dd/MM/yyyy"))
 
                             End If
 
@@ -1126,14 +1126,14 @@ Partial Public Class frmJalreraMail
 
                             If oai.TatFlag Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myDLI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myDLI.CreationTime.Date, "dd/MM/yyyy"))
 
                                 Else
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myDLI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myDLI.CreationTime.Date, "dd/MM/yyyy"))
 
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myDLI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myDLI.CreationTime.Date, "dd/MM/yyyy"))
 
                             End If
 
@@ -1190,14 +1190,14 @@ Partial Public Class frmJalreraMail
 
                             If oai.TatFlag Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myNI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myNI.CreationTime.Date, "dd/MM/yyyy"))
 
                                 Else
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myNI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myNI.CreationTime.Date, "dd/MM/yyyy"))
 
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myNI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myNI.CreationTime.Date, "dd/MM/yyyy"))
 
                             End If
 
@@ -1226,14 +1226,14 @@ Partial Public Class frmJalreraMail
 
                             If oai.TatFlag Then
                                 If tatcmb.SelectedIndex = -1 Then
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myMI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myMI.CreationTime.Date, "dd/MM/yyyy"))
 
                                 Else
-                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myMI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                    DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.tatcmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myMI.CreationTime.Date, "dd/MM/yyyy"))
 
                                 End If
                             Else
-                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myMI.CreationTime.Date, "dd/MM/yyyy").ToString)
+                                DocData.SaveFileInJalrera(Me.Custcmb.SelectedValue.ToString, Me.Filecmb.SelectedValue.ToString, "msg", Me.DocTypecmb.Text, Me.Subjectcmb.Text, Me.TatSbjcmb.Text, SubjectStr, ToTextBox, Me.AccountCbm.Text, 0, Format(Me.myMI.CreationTime.Date, "dd/MM/yyyy"))
 
                             End If
 

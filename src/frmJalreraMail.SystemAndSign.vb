@@ -238,7 +238,7 @@ Partial Public Class frmJalreraMail
             ' A failure here is shown to the user, but filing still goes ahead.
             oai.Setdcfn2()
         Catch ex As Exception
-            MsgBox(ex.Message.ToString)
+            MsgBox(ex.Message)
         End Try
 
         ' Only a single selected mail item (itemType 1) is processed. In every other case nothing
